@@ -1,8 +1,8 @@
 Option Strict Off
 Option Explicit On
-Partial Module C1
+Partial Public Class C1
 
-    Sub P34_DienstPlanSpeichern(ByVal KzAni As Boolean)
+    Public Shared Sub P34_DienstPlanSpeichern(ByVal KzAni As Boolean)
 
         Dim Fst As System.IO.FileStream
         Dim Stw As Object
@@ -577,4 +577,4 @@ Partial Module C1
 
     End Sub
 
-End Module
+End Class

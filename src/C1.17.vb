@@ -2,10 +2,10 @@ Option Strict Off
 Option Explicit On
 
 
-Partial Public Module C1
+Partial Public Class C1
 
     '********************************************************************************************************************
-    Public Sub P56_KreuzungsTabellenIndexErhoehen()
+    Public Shared Sub P56_KreuzungsTabellenIndexErhoehen()
 
         ' Kreuz_Ind counts the filled entries and is the next free slot. The tables grow by 10
         ' when it passes the upper bound. For example, bound 9 (10 slots) and index 10 give bound
@@ -37,7 +37,7 @@ Partial Public Module C1
     End Sub
 
     '********************************************************************************************************************
-    Public Sub P57_KreuzungsVerwendungFeststellen()
+    Public Shared Sub P57_KreuzungsVerwendungFeststellen()
 
         ' ***   Diese Prozedur ermittelt, welches Gleis einer Kreuzung wie oft verwendet wird   ***
 
@@ -116,7 +116,7 @@ Partial Public Module C1
     End Sub
 
     '********************************************************************************************************************
-    Public Sub P58_KreuzungsNrSuchen(ByVal i As Short, ByRef x As Short, ByRef KzF As Boolean)
+    Public Shared Sub P58_KreuzungsNrSuchen(ByVal i As Short, ByRef x As Short, ByRef KzF As Boolean)
 
         KzF = False
 
@@ -134,7 +134,7 @@ Partial Public Module C1
     End Sub
 
     '********************************************************************************************************************
-    Public Sub P59_WeichenRelevanzUndGrundtstellung()
+    Public Shared Sub P59_WeichenRelevanzUndGrundtstellung()
 
         'Diese Prozedur stellt die Relevanz von Weichen fest. Nur relevante Weichen stellt
         'Stellwerk+ im Automatikbetrieb. Weiters werden die Grundstellungen für alle 
@@ -233,7 +233,7 @@ Partial Public Module C1
     End Sub
 
     '********************************************************************************************************************
-    Public Sub P60_KreuzungsRelevanz()
+    Public Shared Sub P60_KreuzungsRelevanz()
 
         ' ***   Diese Prozedur ermittelt die Relevanz von Kreuzungen   ***
 
@@ -261,7 +261,7 @@ Partial Public Module C1
     End Sub
 
     '********************************************************************************************************************
-    Public Sub P61_ElseEigenschaftFeststellen()
+    Public Shared Sub P61_ElseEigenschaftFeststellen()
 
         ' ***   Diese Prozedur stellt die Else-Eigenschaft einiger Startsignale fest   ***
 
@@ -278,7 +278,7 @@ Partial Public Module C1
     End Sub
 
     '********************************************************************************************************************
-    Public Sub P62_TemporaereParameterlisteErstellen(ByVal KzNeu As Boolean, ByVal s As String, ByVal ZielTab As Byte)
+    Public Shared Sub P62_TemporaereParameterlisteErstellen(ByVal KzNeu As Boolean, ByVal s As String, ByVal ZielTab As Byte)
 
         Dim Ind1, Len_s As Short
 
@@ -460,7 +460,7 @@ Partial Public Module C1
     End Sub
 
     '********************************************************************************************************************
-    Public Sub P64_PaZielTabelleAufbauen()
+    Public Shared Sub P64_PaZielTabelleAufbauen()
 
         ' ***   Diese Prozedur erstellt für alle Signale der EEP_Tabelle eine Liste mit Paarungszielen,   ***
         ' ***   wobei es sich nur um Signale handeln kann, die unmittelbar hinter einer Weiche stehen.   ***
@@ -501,7 +501,7 @@ Partial Public Module C1
     End Sub
 
     '********************************************************************************************************************
-    Public Sub P65_PaZielTabellenIndexErhoehen()
+    Public Shared Sub P65_PaZielTabellenIndexErhoehen()
 
         ' The growth rule is the same as for crossings: steps of 10, with all six PaZiel arrays
         ' kept the same size.
@@ -523,7 +523,7 @@ Partial Public Module C1
     End Sub
 
     '********************************************************************************************************************
-    Public Sub P66_PaZielVerwendungFeststellen()
+    Public Shared Sub P66_PaZielVerwendungFeststellen()
 
         ' ***   Diese Prozedur ermittelt, welches passive Ziel wie oft verwendet wird   ***
 
@@ -584,7 +584,7 @@ Partial Public Module C1
     End Sub
 
     '********************************************************************************************************************
-    Public Sub P67_PaZielIDNrSuchen(ByVal i As Short, ByRef x As Short, ByRef KzF As Boolean)
+    Public Shared Sub P67_PaZielIDNrSuchen(ByVal i As Short, ByRef x As Short, ByRef KzF As Boolean)
 
         KzF = False
 
@@ -600,7 +600,7 @@ Partial Public Module C1
     End Sub
 
     '********************************************************************************************************************
-    Public Sub P68_PassivZielNrSuchen(ByVal i As Short, ByRef x As Short, ByRef KzF As Boolean)
+    Public Shared Sub P68_PassivZielNrSuchen(ByVal i As Short, ByRef x As Short, ByRef KzF As Boolean)
 
         KzF = False
 
@@ -614,4 +614,4 @@ Partial Public Module C1
 
     End Sub
 
-End Module
+End Class

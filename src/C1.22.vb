@@ -2,8 +2,6 @@ Partial Public Class C1
 
 #Region " Deklarationen "
 
-    Public Declare Function FNB_x32 Lib "SPSNPEX_x32.dll" Alias "FNB_x32" (ByRef A1 As String) As Boolean 'FNB_x32 liest die Vereinbarungsnummer der eigenen Verfahrens-Lizenz aus.
-    Public Declare Function FNB_x64 Lib "SPSNPEX_x64.dll" Alias "FNB_x64" (ByRef A1 As String) As Boolean
 
 #End Region
 

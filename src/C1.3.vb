@@ -240,6 +240,7 @@ Partial Public Class C1
         Else
             File_Parameter = Pfad_PlanEx & "Einstellungen\Parameter_100.txt"
         End If
+        RegDSN = Pfad_PlanEx & "Einstellungen\Registrierung_100.dsn"
         ' Cleared so that a file without PathReader leaves Pfad_PDF empty and P02 then falls back
         ' to the registry.
         Pfad_PDF = ""

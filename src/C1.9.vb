@@ -1,20 +1,5 @@
 Partial Public Class C1
 
-    Public Shared SigPfeil36_000 As Image
-    Public Shared SigPfeil42_000 As Image
-    Public Shared SigPfeil33_045, SigPfeil36_045, SigPfeil42_045 As Image
-    Public Shared SigPfeil33_090, SigPfeil36_090, SigPfeil42_090 As Image
-    Public Shared SigPfeil33_135, SigPfeil36_135, SigPfeil42_135 As Image
-    Public Shared SigPfeil33_180, SigPfeil36_180, SigPfeil42_180 As Image
-    Public Shared SigPfeil33_225, SigPfeil36_225, SigPfeil42_225 As Image
-    Public Shared SigPfeil33_270, SigPfeil36_270, SigPfeil42_270 As Image
-    Public Shared SigPfeil33_315, SigPfeil36_315, SigPfeil42_315 As Image
-
-
-    Public Shared EEPAnl_LOY As Integer
-    Public Shared EEPAnl_RUX As Integer
-    Public Shared EEPAnl_RUY As Integer
-    Public Shared EEPAkt_LOX, EEPAkt_LOY, EEPAkt_RUX, EEPAkt_RUY As Integer
 
     'EEP_Arrays (K)
     'EEP_Arrays (Gl)

@@ -139,6 +139,9 @@ Partial Public Class C1
     Public Shared PSW_AktName As String
 
     Public Shared KzWeicheQ, KzWeicheZ As Boolean
+    Public Shared F20Funkt As Byte              '   Antwort Form20: 0 Abbruch, 1 ändern, 2 verschieben, 3 entfernen
+    Public Shared Krz_Ausschluss As Boolean     '   Antwort Form15
+    Public Shared Sys_Mess(9) As String         '   Status-Texte
     Public Shared WegLaenge As Single
 
 

@@ -174,106 +174,6 @@ Public Class Form1
         ' the same 9 to 15 range.
         Label9.Text = "V. " + Mid(Pgm_Version, 9, 7) + " - " + Mid(Pgm_Version, 17, 10)
 
-        '   Dezimaltrenner ermitteln  
-        Dim A1 As Single = 1.5                   ' Einfachster Formenwert für Dezimalformat
-        Dim A2 As String = A1.ToString          '   String des Zahlenwertes
-        ' A1 is reused as the loop index. This is harmless because A2 was built from it before the
-        ' loop.
-        For A1 = 1 To Len(A2)
-            If Mid(A2, A1, 1) = "." Or Mid(A2, A1, 1) = "," Then
-
-                DezTrenn = Mid(A2, A1, 1)      '  Substring als Dezimaltrennzeichen (Char-Wert)
-                Exit For
-            End If
-        Next
-
-        ' The decimal separator comes from how the current culture formats 1.5. A point ends the
-        ' program with A-E01-FL001, so it only continues when the separator is a comma. If neither
-        ' character is found, DezTrenn keeps its earlier value.
-        If DezTrenn = "." Then
-            '   -----------------------------------------------------------------------
-            P98_FehlerBehandlungGrundstellen()
-            Fehl_Art = "A"
-            Fehl_Code = "A-E01-FL001"
-            Fehl_Detail = True
-            P99_FehlerBehandlung()
-            '   -----------------------------------------------------------------------
-            Me.Close()
-            Exit Sub
-        End If
-
-        '   -----------------------------------------------------------------------
-        P01_RegistryEintraege(RegKzAbbrechen, Me)
-        If RegKzAbbrechen Then
-            Me.Close()
-            Exit Sub
-        End If
-        '   -----------------------------------------------------------------------
-        Me.Text = "PlanEx_Easy " + Mid(Pgm_Version, 9, 7)
-
-        '   ---------------------------------- Bitmaps laden --------------------------------------
-
-        PictureBox1.Image = Image.FromFile(Pfad_PlanEx & "Symbole\Sym_Easy_Start.jpg")
-        ' Image.FromFile throws if a file is missing or is not a valid image, and nothing in this
-        ' method catches it. Every file named under Symbole must exist, and each file stays locked
-        ' while its image is in use.
-        PictureBox2.Image = Image.FromFile(Pfad_PlanEx & "Symbole\Sym_Easy_Stopp.jpg")
-        PictureBox5.Image = Image.FromFile(Pfad_PlanEx & "Symbole\PlanEx_Easy_Titel.jpg")
-
-        '   Standard-Signale laden
-        SigPfeil33_000 = Image.FromFile(Pfad_PlanEx & "Symbole\Sym_Pfeil_33_000.bmp")
-        ' There are eight directions in 45-degree steps from 000 to 315, each in the variants 33,
-        ' 36 and 42.
-        SigPfeil36_000 = Image.FromFile(Pfad_PlanEx & "Symbole\Sym_Pfeil_36_000.bmp")
-        SigPfeil42_000 = Image.FromFile(Pfad_PlanEx & "Symbole\Sym_Pfeil_42_000.bmp")
-
-        SigPfeil33_045 = Image.FromFile(Pfad_PlanEx & "Symbole\Sym_Pfeil_33_045.bmp")
-        SigPfeil36_045 = Image.FromFile(Pfad_PlanEx & "Symbole\Sym_Pfeil_36_045.bmp")
-        SigPfeil42_045 = Image.FromFile(Pfad_PlanEx & "Symbole\Sym_Pfeil_42_045.bmp")
-
-        SigPfeil33_090 = Image.FromFile(Pfad_PlanEx & "Symbole\Sym_Pfeil_33_090.bmp")
-        SigPfeil36_090 = Image.FromFile(Pfad_PlanEx & "Symbole\Sym_Pfeil_36_090.bmp")
-        SigPfeil42_090 = Image.FromFile(Pfad_PlanEx & "Symbole\Sym_Pfeil_42_090.bmp")
-
-        SigPfeil33_135 = Image.FromFile(Pfad_PlanEx & "Symbole\Sym_Pfeil_33_135.bmp")
-        SigPfeil36_135 = Image.FromFile(Pfad_PlanEx & "Symbole\Sym_Pfeil_36_135.bmp")
-        SigPfeil42_135 = Image.FromFile(Pfad_PlanEx & "Symbole\Sym_Pfeil_42_135.bmp")
-
-        SigPfeil33_180 = Image.FromFile(Pfad_PlanEx & "Symbole\Sym_Pfeil_33_180.bmp")
-        SigPfeil36_180 = Image.FromFile(Pfad_PlanEx & "Symbole\Sym_Pfeil_36_180.bmp")
-        SigPfeil42_180 = Image.FromFile(Pfad_PlanEx & "Symbole\Sym_Pfeil_42_180.bmp")
-
-        SigPfeil33_225 = Image.FromFile(Pfad_PlanEx & "Symbole\Sym_Pfeil_33_225.bmp")
-        SigPfeil36_225 = Image.FromFile(Pfad_PlanEx & "Symbole\Sym_Pfeil_36_225.bmp")
-        SigPfeil42_225 = Image.FromFile(Pfad_PlanEx & "Symbole\Sym_Pfeil_42_225.bmp")
-
-        SigPfeil33_270 = Image.FromFile(Pfad_PlanEx & "Symbole\Sym_Pfeil_33_270.bmp")
-        SigPfeil36_270 = Image.FromFile(Pfad_PlanEx & "Symbole\Sym_Pfeil_36_270.bmp")
-        SigPfeil42_270 = Image.FromFile(Pfad_PlanEx & "Symbole\Sym_Pfeil_42_270.bmp")
-
-        SigPfeil33_315 = Image.FromFile(Pfad_PlanEx & "Symbole\Sym_Pfeil_33_315.bmp")
-        SigPfeil36_315 = Image.FromFile(Pfad_PlanEx & "Symbole\Sym_Pfeil_36_315.bmp")
-        SigPfeil42_315 = Image.FromFile(Pfad_PlanEx & "Symbole\Sym_Pfeil_42_315.bmp")
-
-        '   Gleis-Symbole laden         04.09.2013
-
-        Easy_SoOpt1 = Image.FromFile(Pfad_PlanEx & "Symbole\Easy_SoOpt1.png")
-        Easy_SoOpt2 = Image.FromFile(Pfad_PlanEx & "Symbole\Easy_SoOpt2.png")
-        Easy_SoOpt3 = Image.FromFile(Pfad_PlanEx & "Symbole\Easy_SoOpt3.png")
-
-        '   Faller-Wege-Symbole laden    05.10.2013
-
-        WegAus_L_Akt = Image.FromFile(Pfad_PlanEx & "Symbole\Easy_FaStrAkt_L.bmp")
-        WegAus_R_Akt = Image.FromFile(Pfad_PlanEx & "Symbole\Easy_FaStrAkt_R.bmp")
-        WegAus_M_Akt = Image.FromFile(Pfad_PlanEx & "Symbole\Easy_FaStrAkt_M.bmp")
-        WegAus_L_Aus = Image.FromFile(Pfad_PlanEx & "Symbole\Easy_FaStrAus_L.bmp")
-        WegAus_R_Aus = Image.FromFile(Pfad_PlanEx & "Symbole\Easy_FaStrAus_R.bmp")
-        WegAus_M_Aus = Image.FromFile(Pfad_PlanEx & "Symbole\Easy_FaStrAus_M.bmp")
-        '                                                   '  Kreuzungs-Symbole laden      08.07.2013
-
-        KreuzAnz_Ein = Image.FromFile(Pfad_PlanEx & "Symbole\Haken_Ein.bmp")
-        KreuzAnz_Aus = Image.FromFile(Pfad_PlanEx & "Symbole\Haken_Aus.bmp")
-
         '   Fehlermeldungen laden
         '   ----------------------------------------------------------------------
         '                                 
@@ -524,6 +424,109 @@ Public Class Form1
         FTab(148) = ""
         FTab(149) = ""
         FTab(150) = ""
+
+        Sys_Mess(9) = "Standard-Verb. - bitte warten"
+
+        '   Dezimaltrenner ermitteln  
+        Dim A1 As Single = 1.5                   ' Einfachster Formenwert für Dezimalformat
+        Dim A2 As String = A1.ToString          '   String des Zahlenwertes
+        ' A1 is reused as the loop index. This is harmless because A2 was built from it before the
+        ' loop.
+        For A1 = 1 To Len(A2)
+            If Mid(A2, A1, 1) = "." Or Mid(A2, A1, 1) = "," Then
+
+                DezTrenn = Mid(A2, A1, 1)      '  Substring als Dezimaltrennzeichen (Char-Wert)
+                Exit For
+            End If
+        Next
+
+        ' The decimal separator comes from how the current culture formats 1.5. A point ends the
+        ' program with A-E01-FL001, so it only continues when the separator is a comma. If neither
+        ' character is found, DezTrenn keeps its earlier value.
+        If DezTrenn = "." Then
+            '   -----------------------------------------------------------------------
+            P98_FehlerBehandlungGrundstellen()
+            Fehl_Art = "A"
+            Fehl_Code = "A-E01-FL001"
+            Fehl_Detail = True
+            P99_FehlerBehandlung()
+            '   -----------------------------------------------------------------------
+            Me.Close()
+            Exit Sub
+        End If
+
+        '   -----------------------------------------------------------------------
+        P01_RegistryEintraege(RegKzAbbrechen, Me)
+        If RegKzAbbrechen Then
+            Me.Close()
+            Exit Sub
+        End If
+        '   -----------------------------------------------------------------------
+        Me.Text = "PlanEx_Easy " + Mid(Pgm_Version, 9, 7)
+
+        '   ---------------------------------- Bitmaps laden --------------------------------------
+
+        PictureBox1.Image = Image.FromFile(Pfad_PlanEx & "Symbole\Sym_Easy_Start.jpg")
+        ' Image.FromFile throws if a file is missing or is not a valid image, and nothing in this
+        ' method catches it. Every file named under Symbole must exist, and each file stays locked
+        ' while its image is in use.
+        PictureBox2.Image = Image.FromFile(Pfad_PlanEx & "Symbole\Sym_Easy_Stopp.jpg")
+        PictureBox5.Image = Image.FromFile(Pfad_PlanEx & "Symbole\PlanEx_Easy_Titel.jpg")
+
+        '   Standard-Signale laden
+        SigPfeil33_000 = Image.FromFile(Pfad_PlanEx & "Symbole\Sym_Pfeil_33_000.bmp")
+        ' There are eight directions in 45-degree steps from 000 to 315, each in the variants 33,
+        ' 36 and 42.
+        SigPfeil36_000 = Image.FromFile(Pfad_PlanEx & "Symbole\Sym_Pfeil_36_000.bmp")
+        SigPfeil42_000 = Image.FromFile(Pfad_PlanEx & "Symbole\Sym_Pfeil_42_000.bmp")
+
+        SigPfeil33_045 = Image.FromFile(Pfad_PlanEx & "Symbole\Sym_Pfeil_33_045.bmp")
+        SigPfeil36_045 = Image.FromFile(Pfad_PlanEx & "Symbole\Sym_Pfeil_36_045.bmp")
+        SigPfeil42_045 = Image.FromFile(Pfad_PlanEx & "Symbole\Sym_Pfeil_42_045.bmp")
+
+        SigPfeil33_090 = Image.FromFile(Pfad_PlanEx & "Symbole\Sym_Pfeil_33_090.bmp")
+        SigPfeil36_090 = Image.FromFile(Pfad_PlanEx & "Symbole\Sym_Pfeil_36_090.bmp")
+        SigPfeil42_090 = Image.FromFile(Pfad_PlanEx & "Symbole\Sym_Pfeil_42_090.bmp")
+
+        SigPfeil33_135 = Image.FromFile(Pfad_PlanEx & "Symbole\Sym_Pfeil_33_135.bmp")
+        SigPfeil36_135 = Image.FromFile(Pfad_PlanEx & "Symbole\Sym_Pfeil_36_135.bmp")
+        SigPfeil42_135 = Image.FromFile(Pfad_PlanEx & "Symbole\Sym_Pfeil_42_135.bmp")
+
+        SigPfeil33_180 = Image.FromFile(Pfad_PlanEx & "Symbole\Sym_Pfeil_33_180.bmp")
+        SigPfeil36_180 = Image.FromFile(Pfad_PlanEx & "Symbole\Sym_Pfeil_36_180.bmp")
+        SigPfeil42_180 = Image.FromFile(Pfad_PlanEx & "Symbole\Sym_Pfeil_42_180.bmp")
+
+        SigPfeil33_225 = Image.FromFile(Pfad_PlanEx & "Symbole\Sym_Pfeil_33_225.bmp")
+        SigPfeil36_225 = Image.FromFile(Pfad_PlanEx & "Symbole\Sym_Pfeil_36_225.bmp")
+        SigPfeil42_225 = Image.FromFile(Pfad_PlanEx & "Symbole\Sym_Pfeil_42_225.bmp")
+
+        SigPfeil33_270 = Image.FromFile(Pfad_PlanEx & "Symbole\Sym_Pfeil_33_270.bmp")
+        SigPfeil36_270 = Image.FromFile(Pfad_PlanEx & "Symbole\Sym_Pfeil_36_270.bmp")
+        SigPfeil42_270 = Image.FromFile(Pfad_PlanEx & "Symbole\Sym_Pfeil_42_270.bmp")
+
+        SigPfeil33_315 = Image.FromFile(Pfad_PlanEx & "Symbole\Sym_Pfeil_33_315.bmp")
+        SigPfeil36_315 = Image.FromFile(Pfad_PlanEx & "Symbole\Sym_Pfeil_36_315.bmp")
+        SigPfeil42_315 = Image.FromFile(Pfad_PlanEx & "Symbole\Sym_Pfeil_42_315.bmp")
+
+        '   Gleis-Symbole laden         04.09.2013
+
+        Easy_SoOpt1 = Image.FromFile(Pfad_PlanEx & "Symbole\Easy_SoOpt1.png")
+        Easy_SoOpt2 = Image.FromFile(Pfad_PlanEx & "Symbole\Easy_SoOpt2.png")
+        Easy_SoOpt3 = Image.FromFile(Pfad_PlanEx & "Symbole\Easy_SoOpt3.png")
+
+        '   Faller-Wege-Symbole laden    05.10.2013
+
+        WegAus_L_Akt = Image.FromFile(Pfad_PlanEx & "Symbole\Easy_FaStrAkt_L.bmp")
+        WegAus_R_Akt = Image.FromFile(Pfad_PlanEx & "Symbole\Easy_FaStrAkt_R.bmp")
+        WegAus_M_Akt = Image.FromFile(Pfad_PlanEx & "Symbole\Easy_FaStrAkt_M.bmp")
+        WegAus_L_Aus = Image.FromFile(Pfad_PlanEx & "Symbole\Easy_FaStrAus_L.bmp")
+        WegAus_R_Aus = Image.FromFile(Pfad_PlanEx & "Symbole\Easy_FaStrAus_R.bmp")
+        WegAus_M_Aus = Image.FromFile(Pfad_PlanEx & "Symbole\Easy_FaStrAus_M.bmp")
+        '                                                   '  Kreuzungs-Symbole laden      08.07.2013
+
+        KreuzAnz_Ein = Image.FromFile(Pfad_PlanEx & "Symbole\Haken_Ein.bmp")
+        KreuzAnz_Aus = Image.FromFile(Pfad_PlanEx & "Symbole\Haken_Aus.bmp")
+
 
         '   ------------------------------- Fehlermeldungen lesen 16.02.2014 ----------------------
 
@@ -782,7 +785,7 @@ Str_300:
     End Sub
 
     ' ------------------------------------------------------------------------------------------------
-    Private Sub P00_Registrierung()
+    Friend Sub P00_Registrierung()
         '   04.04.2014
         Form60.ShowDialog()
         If KzRegAbbr Then

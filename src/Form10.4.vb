@@ -50,14 +50,14 @@ Partial Public Class Form10
         Dim D As Boolean
 
         ' ReDim without Preserve clears the results of any earlier run.
-        ReDim DiPla_KonWeichen(2, PEX_Module.DiPla_Index)
-        ReDim DiPla_KonWeiStat(2, PEX_Module.DiPla_Index)
-        ReDim DiPla_KonWeiVerz(2, PEX_Module.DiPla_Index)
-        ReDim DiPla_KonWeiAOrt(2, PEX_Module.DiPla_Index)
-        ReDim DiPla_KonGemWeichen(PEX_Module.DiPla_Index)
-        ReDim DiPla_KonGemWeiStat(PEX_Module.DiPla_Index)
-        ReDim DiPla_KonGemWeiVerz(PEX_Module.DiPla_Index)
-        ReDim DiPla_KonGemWeiAOrt(PEX_Module.DiPla_Index)
+        ReDim DiPla_KonWeichen(2, C1.DiPla_Index)
+        ReDim DiPla_KonWeiStat(2, C1.DiPla_Index)
+        ReDim DiPla_KonWeiVerz(2, C1.DiPla_Index)
+        ReDim DiPla_KonWeiAOrt(2, C1.DiPla_Index)
+        ReDim DiPla_KonGemWeichen(C1.DiPla_Index)
+        ReDim DiPla_KonGemWeiStat(C1.DiPla_Index)
+        ReDim DiPla_KonGemWeiVerz(C1.DiPla_Index)
+        ReDim DiPla_KonGemWeiAOrt(C1.DiPla_Index)
 
         Zeile = 0
 

@@ -269,7 +269,7 @@ Partial Public Class Form10
             '***********************************
             If Umkehr Then
                 '*  Kontaktposition definieren
-                Select Case EEP_VorSigLage(VorSigInd) - 48
+                Select Case Asc(EEP_VorSigLage(VorSigInd)) - 48
                     '#####
                     Case 1
                         ' Subtracting 48 maps the codes of '0' and '1' to 0 and 1. Other values
@@ -307,7 +307,7 @@ Partial Public Class Form10
                 If StaZi_AnmGleisInd(vsig) < 0 Then
 
                     '*  Kontaktposition definieren
-                    Select Case EEP_VorSigLage(VorSigInd) - 48
+                    Select Case Asc(EEP_VorSigLage(VorSigInd)) - 48
                         '#####
                         Case 0
                             Kontakt_Pos(Kontakt_Ind) = "0100"
@@ -430,7 +430,7 @@ Partial Public Class Form10
                 ' This is set again because Gleis may have changed to the partner signal's track.
                 Kontakt_GleisId(Kontakt_Ind) = EEP_GleisId(Gleis).ToString("00000")
 
-                Select Case EEP_SignalLage(Gleis) - 48
+                Select Case Asc(EEP_SignalLage(Gleis)) - 48
                     '###############################
                     Case 0
                         'GK30 Gleiskontakt rechts des Signals

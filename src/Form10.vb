@@ -10,6 +10,10 @@ Partial Public Class Form10
     Private KzFehler As Boolean
     Private KzAlleMain As Boolean
 
+    ' A name that is not a global is run as Lua code, so a contact's Lua function field can hold a
+    ' call with arguments such as PlxZugAnmeld("001").
+    Private Const Lua_FuGes As String = "setmetatable(_ENV, {__index = function(t, n) return load(n) end})"
+
     Private Sub P01_Main()
         ProgressBar1.Value = 5
         ProgressBar1.Refresh()

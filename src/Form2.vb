@@ -51,6 +51,10 @@ Partial Public Class Form2
     ''' </summary>
     Public Shared KzVeraendert As Boolean = False
 
+    Private KzStart, KzAendSperre, KzAendAktiv As Boolean
+    Private SigID As String
+    Private Markzeile As Short              '   im ListView1 gewählte Zeile
+
     Protected Overrides Sub OnLoad(ByVal e As EventArgs)
 
         With OpenFileDialog1

@@ -322,7 +322,7 @@ M10:
             For FCount = 0 To fileArrayEEP_Unp.Length - 1
                 Fileyp = UCase(fileArrayEEP_Unp(FCount).Extension)
                 If Fileyp = ".ini" Or Fileyp = ".INI" Then  ' Nur Inhaltsdateien betrachten
-                    Dim objReader As StreamReader = File.OpenText(Pfad_EEP_Unp & "Gleisstile\Gleise\" & fileArrayEEP_Unp(FCount).ToString)
+                    Dim objReader As StreamReader = File.OpenText(Pfad_EEP_Unp & "Gleisstile\Gleise\" & fileArrayEEP_Unp(FCount).Name)
                     ' ---> öffnen *.ini - Datei zum Lesen
                     Do While objReader.Peek() > -1      ' -1 heisst End of File (EOF)
                         Mopp = objReader.ReadLine() & Environment.NewLine
@@ -351,7 +351,7 @@ M10:
         For FCount = 0 To fileArrayEEP.Length - 1
             Fileyp = UCase(fileArrayEEP(FCount).Extension)
             If Fileyp = ".ini" Or Fileyp = ".INI" Then  ' Nur Inhaltsdateien betrachten
-                Dim objReader As StreamReader = File.OpenText(Pfad_EEP & "Gleisstile\Gleise\" & fileArrayEEP(FCount).ToString)
+                Dim objReader As StreamReader = File.OpenText(Pfad_EEP & "Gleisstile\Gleise\" & fileArrayEEP(FCount).Name)
                 ' ---> öffnen *.ini - Datei zum Lesen
                 Do While objReader.Peek() > -1      ' -1 heisst End of File (EOF)
                     Mopp = objReader.ReadLine() & Environment.NewLine
@@ -386,7 +386,7 @@ M10:
                 If Fileyp = ".3dm" Or Fileyp = ".3DM" Then  ' Nur Inhaltsdateien betrachten
                     GleisStilFile(Index) = fileArrayEEP_Unp(FCount).Name
                     ' DateiSpezifikation gesamt zusammensetzen
-                    Pfad_Gesamt = Pfad_EEP_Unp & "Gleisstile\Gleise\" & fileArrayEEP_Unp(FCount).ToString
+                    Pfad_Gesamt = Pfad_EEP_Unp & "Gleisstile\Gleise\" & fileArrayEEP_Unp(FCount).Name
                     '
                     Dim Datei1 As New IO.FileStream(Pfad_Gesamt, IO.FileMode.Open, IO.FileAccess.Read)
                     ' ---> öffnen *.3dm - Datei zum Lesen
@@ -437,7 +437,7 @@ M10:
             If Fileyp = ".3dm" Or Fileyp = ".3DM" Then  ' Nur Inhaltsdateien betrachten
                 GleisStilFile(Index) = fileArrayEEP(FCount).Name
                 ' DateiSpezifikation gesamt zusammensetzen
-                Pfad_Gesamt = Pfad_EEP & "Gleisstile\Gleise\" & fileArrayEEP(FCount).ToString
+                Pfad_Gesamt = Pfad_EEP & "Gleisstile\Gleise\" & fileArrayEEP(FCount).Name
                 '
                 Dim Datei1 As New IO.FileStream(Pfad_Gesamt, IO.FileMode.Open, IO.FileAccess.Read)
                 ' ---> öffnen *.3dm - Datei zum Lesen

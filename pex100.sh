@@ -1,0 +1,29 @@
+#!/bin/sh
+# Builds PEX100, lays out the EEP stand-in (stubs/) and then
+#   ./pex100.sh test    runs all tests under Xvfb
+#   ./pex100.sh start   starts the program (under Xvfb when no DISPLAY is set)
+set -e
+cd "$(dirname "$0")"
+root=$PWD
+work=${PEX100_WORK:-$root/.work}
+case "$1" in
+  test) proj=tests ;;
+  start) proj=src ;;
+  *) echo "usage: $0 test|start" >&2; exit 2 ;;
+esac
+dotnet build "$proj" -nologo -v q
+out=$root/$proj/bin/Debug
+stubs/licence/build.sh "$out"
+stubs/backslash-links.sh "$out"
+rm -rf "$work"
+export MONO_REGISTRY_PATH="$work/registry" HOME="$work/home" LANG=de_DE.UTF-8 MONO_IOMAP=all
+stubs/eep/setup.sh "$work/EEP"
+cd "$out"
+screen="-screen 0 1280x1024x24"
+if [ "$1" = test ]; then
+  exec xvfb-run -a -s "$screen" mono xunit.console.exe PEX100.Tests.dll -noappdomain -parallel none
+elif [ -n "$DISPLAY" ]; then
+  exec mono PEX100.exe
+else
+  exec xvfb-run -a -s "$screen" mono PEX100.exe
+fi
