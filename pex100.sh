@@ -19,9 +19,9 @@ rm -rf "$work"
 export MONO_REGISTRY_PATH="$work/registry" HOME="$work/home" LANG=de_DE.UTF-8 MONO_IOMAP=all
 stubs/eep/setup.sh "$work/EEP"
 cd "$out"
-screen="-screen 0 1280x1024x24"
+screen="-screen 0 1024x768x24"
 if [ "$1" = test ]; then
-  exec xvfb-run -a -s "$screen" mono xunit.console.exe PEX100.Tests.dll -noappdomain -parallel none
+  exec timeout 1200 xvfb-run -a -s "$screen" mono xunit.console.exe PEX100.Tests.dll -noappdomain -parallel none
 elif [ -n "$DISPLAY" ]; then
   exec mono PEX100.exe
 else

@@ -344,7 +344,7 @@ Partial Public Class Form2
     '***************************************************************************************************************
     '* B16_Button - Button "Enter Signalname Alternativzielsignal Versuch 2" anklicken
     '***************************************************************************************************************
-    Private Sub Button16_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub Button16_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button16.Click
         TextBox5.Visible = True
         TextBox4.Enabled = False
         TextBox5.Enabled = True

@@ -900,7 +900,7 @@ Partial Public Class Form2
 
         If OpenFileDialog2.ShowDialog = DialogResult.OK Then
 
-            EEPAnl_PfadUndName = OpenFileDialog2.FileName
+            EEPAnl_PfadUndName = OpenFileDialog2.FileName.Replace("/", "\")     ' Mono gibt "/" als Trenner
             '
             For IInd = 1 To CShort(Len(EEPAnl_PfadUndName))
                 If Mid(EEPAnl_PfadUndName, IInd, 5) = ".anl3" Then Exit For

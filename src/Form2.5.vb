@@ -50,7 +50,7 @@ Partial Public Class Form2
         If OpenFileDialog1.ShowDialog() = DialogResult.OK Then
             Me.Refresh()
 
-            EEPAnl_PexPfadUndName = OpenFileDialog1.FileName
+            EEPAnl_PexPfadUndName = OpenFileDialog1.FileName.Replace("/", "\")     ' Mono gibt "/" als Trenner
             P14A_EEPAnlagenNamenAbleiten()
 
             Me.Cursor = Cursors.WaitCursor

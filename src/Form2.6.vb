@@ -11,6 +11,10 @@ Partial Public Class Form2
     Dim KzPrio As Byte
     Dim Verzoegerung As Short
 
+    Private Sub RadioButton1_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles RadioButton1.CheckedChanged, RadioButton2.CheckedChanged
+        KzRium = RadioButton1.Checked           '   Richtungs-Umkehr ja / nein
+    End Sub
+
     ''' <summary>
     ''' Splits s at commas into one of four parameter tables chosen by ZielTab (1 to 4); any other
     ''' value changes nothing. KzNeu = True starts an empty table, while False keeps appending to

@@ -386,8 +386,9 @@ Partial Public Class Form21
         Button3.Cursor = Cursors.Hand
 
         ' Either flag closes the dialog right after loading. When P01 set them, the user never
-        ' sees the result.
-        If KzFehler Or C1.KzFehler Then Close()
+        ' sees the result. The close waits until Load has returned: Mono cannot close a form
+        ' inside its own Load.
+        If KzFehler Or C1.KzFehler Then BeginInvoke(New MethodInvoker(AddressOf Close))
 
     End Sub
 
@@ -489,7 +490,6 @@ Partial Public Class Form21
             Button2.ForeColor = System.Drawing.Color.DimGray
             Button2.Enabled = False
             Button2.Cursor = Cursors.No
-            Close()
             Exit Sub
         End If
         ' fc 5 or 6 skips saving below, yet still takes the Case < 7 branch, which enables Button2

@@ -1,7 +1,7 @@
 ''' <summary>
 ''' Answers the program's modal dialogs while a test runs, as a user would: each message (Form3)
-''' is noted by its code and closed with Schließen, or with the option that Antwort names; any
-''' other dialog is handed to Weiter.
+''' is noted by its code and closed with Schließen, or with the option that Antwort names; a file
+''' dialog takes the next path of Dateien; any other dialog is handed to Weiter.
 ''' </summary>
 Friend NotInheritable Class Dialoge
     Implements IDisposable
@@ -9,8 +9,10 @@ Friend NotInheritable Class Dialoge
     Public ReadOnly Codes As New List(Of String)
     ''' <summary>Option button of Form3 to press for a code (4, 5 or 6); else Schließen.</summary>
     Public ReadOnly Antwort As New Dictionary(Of String, Integer)
-    ''' <summary>Handles a dialog other than Form3; returns False to leave it open for now.</summary>
-    Public Weiter As Func(Of Form, Boolean)
+    ''' <summary>Paths to choose, in turn, in the file dialogs (Mono's own dialog form).</summary>
+    Public ReadOnly Dateien As New Queue(Of String)
+    ''' <summary>Handles a dialog other than Form3 and the file dialogs.</summary>
+    Public Weiter As Action(Of Form)
     Private WithEvents Uhr As New Timer With {.Interval = 150}
 
     Public Sub New()
@@ -22,19 +24,27 @@ Friend NotInheritable Class Dialoge
         Dim f = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(x) x.Visible AndAlso x.Modal)
         If f Is Nothing Then Exit Sub
         Dim m = TryCast(f, Form3)
-        If m Is Nothing Then
-            If Weiter IsNot Nothing Then Weiter(f)
-            Exit Sub
+        If m IsNot Nothing Then
+            Codes.Add(m.TextBox1.Text)
+            Dim k As Integer
+            If Antwort.TryGetValue(m.TextBox1.Text, k) Then
+                Klicken(CType(m.Controls.Find("Button" & k, True)(0), Button))
+            ElseIf m.Button2.Enabled Then
+                Klicken(m.Button2)
+            Else
+                Klicken(m.Button4)
+            End If
+        ElseIf f.GetType().Name = "DialogForm" AndAlso Dateien.Count > 0 Then
+            f.Controls.OfType(Of ComboBox)().First(Function(x) Not x.Text.Contains("*")).Text = Dateien.Dequeue()
+            Klicken(f.Controls.OfType(Of Button)().First(Function(x) x.Text = "Open" OrElse x.Text = "Save"))
+        ElseIf Weiter IsNot Nothing Then
+            Weiter(f)
         End If
-        Codes.Add(m.TextBox1.Text)
-        Dim k As Integer
-        If Antwort.TryGetValue(m.TextBox1.Text, k) Then
-            CType(m.Controls.Find("Button" & k, True)(0), Button).PerformClick()
-        ElseIf m.Button2.Enabled Then
-            m.Button2.PerformClick()
-        Else
-            m.Button4.PerformClick()
-        End If
+    End Sub
+
+    ''' <summary>Clicks after this tick, so that a dialog the click opens is answered too.</summary>
+    Public Shared Sub Klicken(b As Button)
+        b.BeginInvoke(New Action(AddressOf b.PerformClick))
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose

@@ -22,11 +22,11 @@ Public Class StartTests
     Public Sub Einstellungs_und_Info_Eintraege_oeffnen_ihre_Dialoge()
         Using d As New Dialoge
             Dim Geoeffnet As New List(Of String)
-            d.Weiter = Function(dlg)
+            d.Weiter = Sub(dlg)
                            Geoeffnet.Add(dlg.Name)
                            dlg.Close()
-                           Return True
-                       End Function
+
+                       End Sub
             Dim f As New Form1
             f.Show()
             f.SignaleAusschließenToolStripMenuItem.PerformClick()

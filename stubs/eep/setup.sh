@@ -13,11 +13,11 @@ here=$(cd "$(dirname "$0")" && pwd)
 
 mkdir -p "$dir/Resourcen/Sounds/Zuege" "$dir/Resourcen/Gleisstile/Gleise" \
          "$dir/Resourcen.Unp/Gleisstile/Gleise" \
-         "$dir/Resourcen/Anlagen/PEX_Beispiele" "$dir/LUA"
+         "$dir/Resourcen/Anlagen/Eigene" "$dir/LUA"
 cp -r "$here/Signale" "$dir/Resourcen/"
 cp -r "$here/Signale" "$dir/Resourcen.Unp/"
 cp "$here"/Gleisstile/* "$dir/Resourcen/Gleisstile/Gleise/"
-cp "$here"/Anlagen/* "$dir/Resourcen/Anlagen/PEX_Beispiele/"
+cp "$here"/Anlagen/* "$dir/Resourcen/Anlagen/"
 touch "$dir/Resourcen/Sounds/Zuege/Pfiff.wav"
 
 for v in "$@"; do
