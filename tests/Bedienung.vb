@@ -1,0 +1,78 @@
+''' <summary>
+''' Steps a user takes in the main window (Form2), through its own controls.
+''' </summary>
+Friend Module Bedienung
+
+    ''' <summary>The folder of the EEP stand-in's layouts, with "/" as Mono's file dialog gives it.</summary>
+    Public Function AnlagenOrdner() As String
+        Return Pfad_EEP_Anlagen_Akt.Replace("\", "/")
+    End Function
+
+    ''' <summary>The program's folder Anlagen_100 with "/".</summary>
+    Public Function PexOrdner() As String
+        Return Pfad_PlanEx.Replace("\", "/") & "Anlagen_100/"
+    End Function
+
+    ''' <summary>Starts the program (Form1) and opens the main window, as Start does.</summary>
+    Public Function Hauptfenster(d As Dialoge) As Form2
+        If d.Weiter Is Nothing Then d.Weiter = AddressOf Beenden
+        For Each Offen In Application.OpenForms.Cast(Of Form).ToList()     ' left open by a failed test
+            Offen.Close()
+        Next
+        Dim f As New Form1
+        f.Show()
+        Dim f2 = PEX100.My.MyProject.Forms.Form2
+        f2.Show()
+        Return f2
+    End Function
+
+    ''' <summary>Ends a dialog as a user would: the import (Form21) with "Weiter" once it has read
+    ''' the layout, any other with its close box.</summary>
+    Public Sub Beenden(dlg As Form)
+        Dim f21 = TryCast(dlg, Form21)
+        If f21 Is Nothing Then
+            dlg.Close()
+        ElseIf f21.Button3.Enabled Then
+            Dialoge.Klicken(If(f21.Button2.Enabled, f21.Button2, f21.Button3))
+        End If
+    End Sub
+
+    ''' <summary>"EEP-Anlage bestimmen" with a layout of the stand-in; an earlier .pex and .pes of it
+    ''' are removed first.</summary>
+    Public Sub Importieren(d As Dialoge, f2 As Form2, Anlage As String)
+        File.Delete(PexOrdner() & Anlage & ".pex")
+        File.Delete(PexOrdner() & "Pes/" & Anlage & ".pes")
+        d.Dateien.Enqueue(AnlagenOrdner() & Anlage & ".anl3")
+        f2.EEPAnlageBestimmenToolStripMenuItem.PerformClick()
+    End Sub
+
+    ''' <summary>Types into a field and leaves it, so its Validating handler runs.</summary>
+    Public Sub Eingeben(t As TextBox, s As String)
+        t.Text = s
+        GetType(Control).GetMethod("OnValidating", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).
+            Invoke(t, {New ComponentModel.CancelEventArgs()})
+    End Sub
+
+    ''' <summary>A timetable row for all trains from signal Start to signal Ziel, without reversal.</summary>
+    Public Sub ZeileAnlegen(f2 As Form2, Start As String, Ziel As String)
+        f2.Button2.PerformClick()           ' Alle Züge
+        f2.Button6.PerformClick()           ' OK
+        f2.Button25.PerformClick()          ' Strecke
+        f2.Button11.PerformClick()          ' Start
+        Eingeben(f2.TextBox1, Start)
+        f2.Button17.PerformClick()
+        f2.Button12.PerformClick()          ' Ziel
+        Eingeben(f2.TextBox2, Ziel)
+        f2.Button18.PerformClick()
+        f2.Button23.PerformClick()          ' weiter zum Ablaufplan
+        f2.RadioButton2.Checked = True      ' keine Richtungs-Umkehr
+        f2.Button10.PerformClick()          ' Übernehmen
+    End Sub
+
+    ''' <summary>The rows of the timetable list as "start>target:route".</summary>
+    Public Function Zeilen(f2 As Form2) As String()
+        Return f2.ListView1.Items.Cast(Of ListViewItem).
+            Select(Function(i) i.SubItems(3).Text & ">" & i.SubItems(4).Text & ":" & i.SubItems(9).Text).ToArray()
+    End Function
+
+End Module
