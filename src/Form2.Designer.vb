@@ -278,6 +278,7 @@ Partial Class Form2
         '
         Me.TextBox1.Location = New System.Drawing.Point(100, 22)
         Me.TextBox1.Size = New System.Drawing.Size(60, 20)
+        Me.TextBox1.CausesValidation = False
         Me.TextBox1.Name = "TextBox1"
         '
         'Button17
@@ -302,6 +303,7 @@ Partial Class Form2
         '
         Me.TextBox2.Location = New System.Drawing.Point(100, 50)
         Me.TextBox2.Size = New System.Drawing.Size(60, 20)
+        Me.TextBox2.CausesValidation = False
         Me.TextBox2.Name = "TextBox2"
         '
         'Button18
@@ -326,6 +328,7 @@ Partial Class Form2
         '
         Me.TextBox4.Location = New System.Drawing.Point(100, 78)
         Me.TextBox4.Size = New System.Drawing.Size(60, 20)
+        Me.TextBox4.CausesValidation = False
         Me.TextBox4.Name = "TextBox4"
         '
         'Button20
@@ -350,6 +353,7 @@ Partial Class Form2
         '
         Me.TextBox5.Location = New System.Drawing.Point(100, 106)
         Me.TextBox5.Size = New System.Drawing.Size(60, 20)
+        Me.TextBox5.CausesValidation = False
         Me.TextBox5.Name = "TextBox5"
         '
         'Button21

@@ -75,4 +75,11 @@ Friend Module Bedienung
             Select(Function(i) i.SubItems(3).Text & ">" & i.SubItems(4).Text & ":" & i.SubItems(9).Text).ToArray()
     End Function
 
+    ''' <summary>Clicks a timetable row, which opens Form20 with its choices.</summary>
+    Public Sub ZeileWaehlen(f2 As Form2, Zeile As Integer)
+        f2.ListView1.Items(Zeile).Focused = True
+        GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).
+            Invoke(f2.ListView1, {EventArgs.Empty})
+    End Sub
+
 End Module

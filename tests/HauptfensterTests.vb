@@ -22,6 +22,9 @@ Public Class HauptfensterTests
             d.Dateien.Enqueue(PexOrdner() & "PEX_Strecke.pex")
             f2.Button7.PerformClick()                   ' PlanEx-Anlage laden
             Assert.Equal({"S0001>S0002:2,3,4"}, Zeilen(f2))
+            d.Antwort("F-E02-ME001") = 4                ' Ablaufplan löschen: Ja
+            f2.AblaufplanLöschenToolStripMenuItem.PerformClick()
+            Assert.Empty(Zeilen(f2))
             f2.Close()
         End Using
     End Sub
@@ -48,6 +51,111 @@ Public Class HauptfensterTests
             ZeileAnlegen(f2, "3", "4")
             Assert.Equal({"S0003>S0004:12,13,14,15"}, Zeilen(f2))
             f2.Close()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Zeilen_verschieben_aendern_und_entfernen_ueber_Form20()
+        Using d As New Dialoge
+            Dim Wahl As Button = Nothing, Nach As String = Nothing
+            d.Weiter = Sub(dlg)
+                           If TypeOf dlg Is Form20 Then
+                               Dialoge.Klicken(Wahl)
+                           ElseIf TypeOf dlg Is Form19 Then
+                               CType(dlg, Form19).TextBox1.Text = Nach
+                               Dialoge.Klicken(CType(dlg, Form19).Button1)
+                           Else
+                               Beenden(dlg)
+                           End If
+                       End Sub
+            Dim f2 = Hauptfenster(d)
+            Importieren(d, f2, "PEX_Strecke")
+            ZeileAnlegen(f2, "1", "2")
+            ZeileAnlegen(f2, "2", "3")
+            Assert.Equal({"S0001>S0002:2,3,4", "S0002>S0003:4,5,6"}, Zeilen(f2))
+
+            Wahl = PEX100.My.MyProject.Forms.Form20.Button2 : Nach = "2"
+            ZeileWaehlen(f2, 0)                         ' verschieben hinter Zeile 2
+            Assert.Equal({"S0002>S0003:4,5,6", "S0001>S0002:2,3,4"}, Zeilen(f2))
+
+            Wahl = PEX100.My.MyProject.Forms.Form20.Button1
+            ZeileWaehlen(f2, 1)                         ' ändern: Verzögerung und Priorität
+            f2.TextBox6.Text = "5"
+            f2.TextBox7.Text = "1"
+            f2.Button10.PerformClick()
+            Assert.Equal({"5", "1"}, {f2.ListView1.Items(1).SubItems(7).Text, f2.ListView1.Items(1).SubItems(8).Text})
+
+            Wahl = PEX100.My.MyProject.Forms.Form20.Button3
+            ZeileWaehlen(f2, 0)                         ' entfernen
+            Assert.Equal({"S0001>S0002:2,3,4"}, Zeilen(f2))
+            Assert.Empty(d.Codes)
+
+            f2.Close()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Signal_Eingaben_werden_geprueft()
+        Using d As New Dialoge
+            Dim f2 = Hauptfenster(d)
+            Importieren(d, f2, "PEX_Strecke")
+            f2.Button2.PerformClick()
+            f2.Button6.PerformClick()
+            f2.Button25.PerformClick()
+            f2.Button11.PerformClick()
+            Eingeben(f2.TextBox1, "x")
+            Eingeben(f2.TextBox1, "9")
+            Eingeben(f2.TextBox1, "1")
+            f2.Button17.PerformClick()
+            f2.Button12.PerformClick()
+            Eingeben(f2.TextBox2, "1")
+            f2.Button18.PerformClick()
+            Assert.Equal({"E-E02-P2301", "E-E02-P2302", "E-E02-BU181"}, d.Codes)
+            f2.Close()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Anlage_ohne_Gleise_endet_mit_A_E21_P1206()
+        Using d As New Dialoge
+            Dim f2 = Hauptfenster(d)
+            File.WriteAllText(AnlagenOrdner() & "PEX_Leer.anl3", "<sutrackp><Gleissystem GleissystemID=""1""/></sutrackp>")
+            Importieren(d, f2, "PEX_Leer")
+            Assert.Equal({"A-E21-P1206"}, d.Codes)
+            Assert.False(File.Exists(PexOrdner() & "PEX_Leer.pex"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Laden_mit_unbekanntem_Signal_listet_es_in_Form11()
+        Using d As New Dialoge
+            Dim Liste As String() = Nothing
+            d.Weiter = Sub(dlg)
+                           If TypeOf dlg Is Form11 Then Liste = CType(dlg, Form11).ListView1.Items.Cast(Of ListViewItem).Select(Function(i) i.Text & " " & i.SubItems(1).Text).ToArray()
+                           Beenden(dlg)
+                       End Sub
+            Dim f2 = Hauptfenster(d)
+            Importieren(d, f2, "PEX_Strecke")
+            ZeileAnlegen(f2, "1", "2")
+            f2.Button8.PerformClick()
+            f2.Close()
+            Dim Ini = Pfad_EEP.Replace("\", "/") & "Signale/Signale/Ks_Einfahrsignal.ini"
+            Dim IniUnp = Pfad_EEP_Unp.Replace("\", "/") & "Signale/Signale/Ks_Einfahrsignal.ini"
+            File.Move(Ini, Ini & ".weg") : File.Move(IniUnp, IniUnp & ".weg")
+            Try
+                d.Antwort("W-E02-P1401") = 4                ' Liste
+                f2 = PEX100.My.MyProject.Forms.Form2
+                f2.Show()
+                d.Dateien.Enqueue(PexOrdner() & "PEX_Strecke.pex")
+                f2.Button7.PerformClick()
+                Assert.Equal({"3 Ks_Einfahrsignal"}, Liste)
+                Assert.Equal({"S0001>S0002:2,3,4"}, Zeilen(f2))
+                f2.Close()
+            Finally
+                File.Move(Ini & ".weg", Ini) : File.Move(IniUnp & ".weg", IniUnp)
+                File.Delete(Pfad_PlanEx & "SignalKontrolle.txt")     ' it now holds the signal as unknown,
+                SigKon_Ind = 0                                          ' as does the table a new start reads
+            End Try
         End Using
     End Sub
 
