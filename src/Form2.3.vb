@@ -940,7 +940,7 @@ Partial Public Class Form2
         Dim FileName As String
         FileName = Nothing
 
-        FileName = EEPAnl_Name & ".pex"
+        FileName = Pfad_PlanEx & "Anlagen_100\" & EEPAnl_Name & ".pex"
 
         ' If a file of that name exists, the user is asked whether to go on, and only "Ja" lets
         ' loading continue. If no such file exists, the check passes without asking.

@@ -12,10 +12,14 @@ Public Class HauptfensterTests
             ZeileAnlegen(f2, "1", "2")
             Assert.Equal({"S0001>S0002:2,3,4"}, Zeilen(f2))
 
+            d.Antwort("F-E02-BU091") = 5                ' Schließen ohne Sichern? Nein
+            f2.Button9.PerformClick()
+            Assert.False(f2.IsDisposed)
             f2.Button8.PerformClick()                   ' Speichern
             Assert.Contains("H-E02-P3401", d.Codes)
-            f2.Button9.PerformClick()                   ' Schließen
+            f2.Button9.PerformClick()                   ' Schließen, nun ohne Frage
             Assert.True(f2.IsDisposed)
+            Assert.Equal({"F-E02-BU091", "H-E02-P3401"}, d.Codes)
 
             f2 = PEX100.My.MyProject.Forms.Form2
             f2.Show()
@@ -38,6 +42,15 @@ Public Class HauptfensterTests
             ZeileAnlegen(f2, "1", "3")
             Assert.Equal({"S0001>S0003:2,3,6,7"}, Zeilen(f2))
             Assert.Empty(d.Codes)
+            f2.Close()
+
+            f2 = PEX100.My.MyProject.Forms.Form2            ' die Anlage noch einmal einlesen
+            f2.Show()
+            d.Antwort("F-E02-P0701") = 4
+            d.Dateien.Enqueue(AnlagenOrdner() & "PEX_Weiche.anl3")
+            f2.EEPAnlageBestimmenToolStripMenuItem.PerformClick()
+            Assert.Equal({"F-E02-P0701"}, d.Codes)
+            Assert.Equal(8, EEP_Ind)
             f2.Close()
         End Using
     End Sub
