@@ -25,9 +25,9 @@ stubs/eep/setup.sh "$work/EEP"
 cd "$out"
 screen="-screen 0 1024x768x24"
 if [ "$1" = test ]; then
-  exec timeout 1200 xvfb-run -a -s "$screen" mono xunit.console.exe PEX100.Tests.dll -noappdomain -parallel none
+  exec timeout 1200 xvfb-run -a -s "$screen" mono --debug xunit.console.exe PEX100.Tests.dll -noappdomain -parallel none
 elif [ -n "$DISPLAY" ]; then
-  exec mono PEX100.exe
+  exec mono --debug PEX100.exe
 else
-  exec xvfb-run -a -s "$screen" mono PEX100.exe
+  exec xvfb-run -a -s "$screen" mono --debug PEX100.exe
 fi

@@ -55,7 +55,7 @@ Partial Public Class C1
 
         'Prüfen auf unterschiedliche Auswahlbedingungen bei gleichem Ziel- und Startsignal   *****
         ' *********************************************************************************************
-        While Zaehler_I <= Next_Dipla_Index - 1
+        While Zaehler_I <= DiPla_Index - 1
             ' Conflicts are checked only for rows with direction reversal set, and only for
             ' targets whose track has EEP_SignalRiUm.
             If Not DiPla_RichtUmkehr(Zaehler_I) Then
@@ -73,7 +73,7 @@ Partial Public Class C1
                         ' *** Schleife zum Auffinden der von 'I' verschiedenen 'Y'-Fahrstrassen-Zeilen. ***************
                         ' *********************************************************************************************
                         Dim DiPla_Z As Short = 0
-                        While DiPla_Z <= Next_Dipla_Index
+                        While DiPla_Z <= DiPla_Index
                             If Not (DiPla_StartSignalInd(DiPla_Z) = ZielSignalIndex) Then
                             Else
                                 ' No selection comparison is made when either row index is 0.
@@ -297,7 +297,7 @@ KeineAnzeigeNoetig:
 
 BearbeitungBeenden:
             Zaehler_I = Zaehler_I + 1
-        Loop While Zaehler_I < Next_Dipla_Index - 1
+        Loop While Zaehler_I < DiPla_Index - 1
 
         ' ******************************************************************************************
         ' *** Das Array mit den Dynamischen Signalen der Tabelle 'StaZiEEP' für den Archivnamen holen ***

@@ -5,7 +5,7 @@ Partial Public Class Form10
     ''' IDs of crossings that get release contacts, filled by P54 and read by P55; FreigabeKreuz_Ind
     ''' holds the count in use.
     ''' </summary>
-    Dim FreigabeKreuz() As Short
+    Dim FreigabeKreuz(0) As Short
     Dim FreigabeKreuz_Ind As Short
 
     Private Sub P53_WeichenFreigabeKontakteGenerieren()

@@ -16,15 +16,15 @@ Partial Public Class Form10
     ''' P97_KoMaIndErhoehen is called. All is "A" for global and "N" for plan rows. Obj is one of S,
     ''' Z, R, W, K, P. Weg is 0 when the row is not tied to one alternative target.
     ''' </summary>
-    Dim KoMaAll() As Char
-    Dim KoMaDip() As Short
-    Dim KoMaWeg() As Byte
-    Dim KoMaObj() As Char
-    Dim KoMaInd() As Short
-    Dim KoMaKey() As String
-    Dim KoMaSta() As Char
-    Dim KoMaAkt() As Short
-    Dim KoMaSlo() As Short
+    Dim KoMaAll(0) As Char
+    Dim KoMaDip(0) As Short
+    Dim KoMaWeg(0) As Byte
+    Dim KoMaObj(0) As Char
+    Dim KoMaInd(0) As Short
+    Dim KoMaKey(0) As String
+    Dim KoMaSta(0) As Char
+    Dim KoMaAkt(0) As Short
+    Dim KoMaSlo(0) As Short
     Dim KoMa_Ind As Short
 
     Private Sub P73_KonfliktManagementEinrichten()

@@ -7,21 +7,21 @@ Partial Public Class Form10
     ''' Per-route lists are indexed (route 0 to 2, entry). Gem holds the entries shared by the
     ''' routes of one row. Ges holds those found in every row.
     ''' </summary>
-    Dim KonWeichen(,) As Short
-    Dim KonWeiStat(,) As Char
-    Dim KonWeiVerz(,) As Char
-    Dim KonWeiAOrt(,) As String
+    Dim KonWeichen(2, 0) As Short
+    Dim KonWeiStat(2, 0) As Char
+    Dim KonWeiVerz(2, 0) As Char
+    Dim KonWeiAOrt(2, 0) As String
     Dim KonWei_Dim As Short
-    Dim KonWei_Ind() As Short
-    Dim KonWeiGem() As Short
-    Dim KonWeiGemStat() As Char
-    Dim KonWeiGemVerz() As Char
-    Dim KonWeiGemAOrt() As String
+    Dim KonWei_Ind(2) As Short
+    Dim KonWeiGem(0) As Short
+    Dim KonWeiGemStat(0) As Char
+    Dim KonWeiGemVerz(0) As Char
+    Dim KonWeiGemAOrt(0) As String
     Dim KonWeiGem_Dim As Short
     Dim KonWeiGem_Ind As Short
-    Dim KonWeiGes() As Short
-    Dim KonWeiGesStat() As Char
-    Dim KonWeiGesVerz() As Char
+    Dim KonWeiGes(0) As Short
+    Dim KonWeiGesStat(0) As Char
+    Dim KonWeiGesVerz(0) As Char
     Dim KonWeiGes_Dim As Short
     Dim KonWeiGes_Ind As Short
 

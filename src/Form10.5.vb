@@ -7,30 +7,30 @@ Partial Public Class Form10
     ''' There is one row per target path (0 to 2) and one column per recorded crossing. KonKreuz_Ind
     ''' holds each row's fill count.
     ''' </summary>
-    Private KonKreuz(,) As Short
-    Private KonKreuzAOrt(,) As String
+    Private KonKreuz(2, 0) As Short
+    Private KonKreuzAOrt(2, 0) As String
     Private KonKreuz_Dim As Short
-    Private KonKreuz_Ind() As Short
-    Private KonKreuzGem() As Short
-    Private KonKreuzGemAOrt() As String
+    Private KonKreuz_Ind(2) As Short
+    Private KonKreuzGem(0) As Short
+    Private KonKreuzGemAOrt(0) As String
     Private KonKreuzGem_Dim As Short
     Private KonKreuzGem_Ind As Short
-    Private KonKreuzGes() As Short
-    Private KonKreuzAnz() As Short
+    Private KonKreuzGes(0) As Short
+    Private KonKreuzAnz(0) As Short
     Private KonKreuzGes_Dim As Short
     Private KonKreuzGes_Ind As Short
 
 
-    Private KonPaZiel(,) As Short
-    Private KonPaZielAOrt(,) As String
+    Private KonPaZiel(2, 0) As Short
+    Private KonPaZielAOrt(2, 0) As String
     Private KonPaZiel_Dim As Short
-    Private KonPaZiel_Ind() As Short
-    Private KonPaZielGem() As Short
-    Private KonPaZielGemAOrt() As String
+    Private KonPaZiel_Ind(2) As Short
+    Private KonPaZielGem(0) As Short
+    Private KonPaZielGemAOrt(0) As String
     Private KonPaZielGem_Dim As Short
     Private KonPaZielGem_Ind As Short
-    Private KonPaZielGes() As Short
-    Private KonPaZielAnz() As Short
+    Private KonPaZielGes(0) As Short
+    Private KonPaZielAnz(0) As Short
     Private KonPaZielGes_Dim As Short
     Private KonPaZielGes_Ind As Short
 

@@ -7,14 +7,14 @@ Partial Public Class Form10
 	Inherits System.Windows.Forms.Form
 
 
-    Private WeiStr_Zeile() As Short
-    Private WeiStr_Weg() As Short
-    Private WeiStr_WeicheId() As Short
-    Private WeiStr_Funktion() As Byte
+    Private WeiStr_Zeile(0) As Short
+    Private WeiStr_Weg(0) As Short
+    Private WeiStr_WeicheId(0) As Short
+    Private WeiStr_Funktion(0) As Byte
     Private WeiStr_SignalGK3() As Short
     Private WeiStr_Ind As Short
     Private WeiStr_Dim As Short
-    Private Start_WeiStr() As Short
+    Private Start_WeiStr(0) As Short
 
     '------------------------------------------------------------------------------------
     '   Name    :    P42_AllgemeineInitialisierungen

@@ -11,7 +11,7 @@ Partial Public Class Form10
     ''' Switch IDs to release, without duplicates beyond those copied from KonWeiGes.
     ''' FreigabeWeiche_Ind is the count and also the next free index, and P95 increases it.
     ''' </summary>
-    Dim FreigabeWeiche() As Short
+    Dim FreigabeWeiche(0) As Short
     Dim FreigabeWeiche_Ind As Short
 
     '############################################################################################################################

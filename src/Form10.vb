@@ -14,6 +14,26 @@ Partial Public Class Form10
     ' call with arguments such as PlxZugAnmeld("001").
     Private Const Lua_FuGes As String = "setmetatable(_ENV, {__index = function(t, n) return load(n) end})"
 
+    Private Sub Form10_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
+        P01_Main()
+        If KzAlleMain Then
+            C3.P01_Main()                       '   Automatisierung: neue Anlage mit den Kontakten
+            If Not C1.KzFehler Then
+                ProgressBar1.Value = 100
+                Label5.Text = "Export abgeschlossen"
+            End If
+        End If
+        Me.Cursor = Cursors.Default
+        Button3.Enabled = True
+        Button3.BackColor = Color.Lime
+        Button3.ForeColor = Color.Black
+        Button3.Cursor = Cursors.Hand
+    End Sub
+
+    Private Sub Button3_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button3.Click
+        Me.Close()
+    End Sub
+
     Private Sub P01_Main()
         ProgressBar1.Value = 5
         ProgressBar1.Refresh()

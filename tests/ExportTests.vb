@@ -1,0 +1,75 @@
+''' <summary>Export of a saved timetable (Form10) and the automation stage (C3).</summary>
+Public Class ExportTests
+
+    <Fact>
+    Public Sub Export_schreibt_Skripte_Kontakte_und_neue_Anlage()
+        Using d As New Dialoge
+            Dim Ende As Integer = -1
+            d.Weiter = Sub(dlg)
+                           Dim f10 = TryCast(dlg, Form10)
+                           If f10 Is Nothing Then
+                               Beenden(dlg)
+                           ElseIf f10.Button3.Enabled Then
+                               Ende = f10.ProgressBar1.Value
+                               Dialoge.Klicken(f10.Button3)
+                           End If
+                       End Sub
+            Dim f2 = Hauptfenster(d)
+            Importieren(d, f2, "PEX_Strecke")
+            ZeileAnlegen(f2, "1", "2")
+            ZeileAnlegen(f2, "2", "3")
+            f2.Button8.PerformClick()
+            f2.Button5.PerformClick()                   ' Export
+            Assert.Equal(100, Ende)
+            Assert.Equal({"H-E02-P3401"}, d.Codes)
+            Dim Lua = Pfad_EEP_Lua.Replace("\", "/") & "PEX_Strecke"
+            For Each Skript In {Lua & "_PlanExVorspann.Lua", Lua & "_PlanExMain.Lua", Lua & "_PlanExFunktionen.Lua",
+                                PexOrdner() & "Lua/PEX_Strecke.pla"}
+                Assert.True(LuaGueltig(Skript), Skript)
+            Next
+            Assert.True(File.Exists(PexOrdner() & "Lua/PEX_Strecke.plu"))
+            Assert.Contains(File.ReadAllLines(PexOrdner() & "PEX_Strecke.pex", Text.Encoding.Default), Function(z) z.StartsWith("Kontakt="))
+            Dim Neu = File.ReadAllText(AnlagenOrdner() & "PEX_Strecke_Neu.anl3")
+            Assert.Contains("LuaFn=""PlxZugAnmeld(&quot;001&quot;)""", Neu)
+            Assert.Contains("LuaFn=""PlxZielFreig(", Neu)
+            f2.Close()
+        End Using
+    End Sub
+
+    ''' <summary>Lua's own compiler checks the syntax (luac -p).</summary>
+    Private Shared Function LuaGueltig(Datei As String) As Boolean
+        Dim p = Process.Start(New ProcessStartInfo("luac5.4", "-p """ & Datei & """") With {.UseShellExecute = False})
+        p.WaitForExit()
+        Return p.ExitCode = 0
+    End Function
+
+    <Fact>
+    Public Sub Export_nach_Aenderung_der_Anlage_endet_mit_A_E00_C0301()
+        Using d As New Dialoge
+            d.Weiter = Sub(dlg)
+                           Dim f10 = TryCast(dlg, Form10)
+                           If f10 Is Nothing Then
+                               Beenden(dlg)
+                           ElseIf f10.Button3.Enabled Then
+                               Dialoge.Klicken(f10.Button3)
+                           End If
+                       End Sub
+            Dim f2 = Hauptfenster(d)
+            Importieren(d, f2, "PEX_Weiche")
+            ZeileAnlegen(f2, "1", "3")
+            f2.Button8.PerformClick()
+            Dim Anl = AnlagenOrdner() & "PEX_Weiche.anl3"
+            Dim Alt = File.ReadAllText(Anl)
+            File.AppendAllText(Anl, "<!-- in EEP geändert -->")
+            Try
+                f2.Button5.PerformClick()
+            Finally
+                File.WriteAllText(Anl, Alt)
+            End Try
+            Assert.Equal({"H-E02-P3401", "A-E00-C0301"}, d.Codes)
+            Assert.False(File.Exists(AnlagenOrdner() & "PEX_Weiche_Neu.anl3"))
+            f2.Close()
+        End Using
+    End Sub
+
+End Class
