@@ -25,7 +25,7 @@ stubs/eep/setup.sh "$work/EEP"
 cd "$out"
 screen="-screen 0 1024x768x24"
 if [ "$1" = test ]; then
-  exec timeout 1200 xvfb-run -a -s "$screen" mono --debug xunit.console.exe PEX100.Tests.dll -noappdomain -parallel none
+  exec timeout 1200 xvfb-run -a -s "$screen" mono --debug xunit.console.exe PEX100.Tests.dll -noappdomain -parallel none -verbose
 elif [ -n "$DISPLAY" ]; then
   exec mono --debug PEX100.exe
 else

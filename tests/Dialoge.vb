@@ -14,6 +14,7 @@ Friend NotInheritable Class Dialoge
     ''' <summary>Handles a dialog other than Form3 and the file dialogs.</summary>
     Public Weiter As Action(Of Form)
     Private WithEvents Uhr As New Timer With {.Interval = 150}
+    Private Offen As Form3
 
     Public Sub New()
         Uhr.Start()
@@ -25,10 +26,13 @@ Friend NotInheritable Class Dialoge
         If f Is Nothing Then Exit Sub
         Dim m = TryCast(f, Form3)
         If m IsNot Nothing Then
-            Codes.Add(m.TextBox1.Text)
-            Dim k As Integer
-            If Antwort.TryGetValue(m.TextBox1.Text, k) Then
-                Klicken(CType(m.Controls.Find("Button" & k, True)(0), Button))
+            If m IsNot Offen Then Codes.Add(m.TextBox1.Text)
+            Offen = Nothing
+            Dim k As Integer, b As Button = Nothing
+            If Antwort.TryGetValue(m.TextBox1.Text, k) Then b = CType(m.Controls.Find("Button" & k, True)(0), Button)
+            If b IsNot Nothing AndAlso b.Visible AndAlso b.Enabled Then
+                Klicken(b)                          ' a choice that leaves the message open (7) is
+                If k = 7 Then Offen = m             ' followed by Schließen
             ElseIf m.Button2.Enabled Then
                 Klicken(m.Button2)
             Else

@@ -60,4 +60,164 @@ Public Class StartTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub Mehrere_EEP_Versionen_mit_VersWahl_J_laesst_in_Form5_waehlen()
+        Const Schluessel = "Software\Trend\EEP 14.00\EEXP"
+        Dim k13 = Registry.LocalMachine.OpenSubKey("Software\Trend\EEP 13.00\EEXP")
+        Dim k = Registry.LocalMachine.CreateSubKey(Schluessel)
+        k.SetValue("Directory", k13.GetValue("Directory")) : k.SetValue("VERSION", 786432)
+        Registry.CurrentUser.CreateSubKey(Schluessel).SetValue("ANLPath",
+            Registry.CurrentUser.OpenSubKey("Software\Trend\EEP 13.00\EEXP").GetValue("ANLPath"))
+        Try
+            Using e As New Einstellungen("VersWahl=J"), d As New Dialoge
+                Dim Versionen As String = Nothing
+                d.Weiter = Sub(dlg)
+                               Dim f5 = CType(dlg, Form5)
+                               Versionen = String.Join("", {f5.RadioButton1, f5.RadioButton2, f5.RadioButton3, f5.RadioButton4, f5.RadioButton5}.Select(Function(r) If(r.Enabled, "1", "0")))
+                               f5.RadioButton4.Checked = True
+                               Dialoge.Klicken(f5.Button1)
+                           End Sub
+                Dim f As New Form1
+                f.Show()
+                Assert.Equal("00110", Versionen)
+                Assert.Equal(14, EEP_AktVers)
+                Assert.True(f.Visible)
+                f.Close()
+            End Using
+        Finally
+            Registry.LocalMachine.DeleteSubKeyTree(Schluessel)
+            Registry.CurrentUser.DeleteSubKeyTree(Schluessel)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Update_Pruefung_ohne_Web_meldet_H_E01_P0201_die_sich_ausschliessen_laesst()
+        ' The page is fetched through a proxy on a closed port of this machine: no answer.
+        Net.WebRequest.DefaultWebProxy = New Net.WebProxy("http://127.0.0.1:9")
+        Try
+            Using e As New Einstellungen("ChkUpdat=J"), d As New Dialoge
+                d.Antwort("H-E01-P0201") = 7                    ' Meldung künftig ausschließen
+                Dim f As New Form1
+                f.Show()
+                Assert.True(f.Visible)
+                Assert.Equal({"H-E01-P0201"}, d.Codes)
+                Assert.Equal({"H-E01-P0201"}, File.ReadAllLines(Pfad_PlanEx & "MeldAusschl.txt"))
+                f.Close()
+                f = New Form1
+                f.Show()
+                Assert.Equal({"H-E01-P0201"}, d.Codes)          ' not shown again
+                f.Close()
+                Dim f2 = Hauptfenster(d)                        ' Form2's menu clears the list
+                f2.MeldungsToolStripMenuItem.PerformClick()
+                Assert.False(File.Exists(Pfad_PlanEx & "MeldAusschl.txt"))
+                f2.Close()
+            End Using
+        Finally
+            Net.WebRequest.DefaultWebProxy = Nothing
+            AusInd = 0
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Andere_Version_auf_der_Seite_bietet_das_Update_an()
+        Dim Server As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        Server.Start()
+        Dim Anfrage = Threading.Tasks.Task.Run(
+            Sub()
+                Using c = Server.AcceptTcpClient(), s = c.GetStream()
+                    Dim Puffer(4095) As Byte
+                    s.Read(Puffer, 0, Puffer.Length)
+                    Dim Seite = Text.Encoding.UTF8.GetBytes("HTTP/1.0 200 OK" & vbCrLf & "Content-Type: text/html" & vbCrLf & vbCrLf &
+                                                           "<p>PlanEx_Easy (interne Kennung PEX100-V1.0.026/01.12.2026)</p>")
+                    s.Write(Seite, 0, Seite.Length)
+                End Using
+            End Sub)
+        Net.WebRequest.DefaultWebProxy = New Net.WebProxy("http://127.0.0.1:" & CType(Server.LocalEndpoint, Net.IPEndPoint).Port)
+        Try
+            Using e As New Einstellungen("ChkUpdat=J"), d As New Dialoge
+                Dim Angebot As String = Nothing
+                d.Weiter = Sub(dlg)
+                               Angebot = CType(dlg, Form4).Label1.Text
+                               Dialoge.Klicken(CType(dlg, Form4).Button1)      ' jetzt aktualisieren
+                           End Sub
+                Dim f As New Form1
+                Record.Exception(Sub() f.Show())                ' the start window closes in Load
+                Assert.Contains("PEX100-V1.0.026", Angebot)
+                Assert.True(KzUpdateAktiv)
+                Assert.True(f.IsDisposed)
+            End Using
+        Finally
+            Net.WebRequest.DefaultWebProxy = Nothing
+            KzUpdateAktiv = False
+            Server.Stop()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Sonstige_Einstellungen_pruefen_Eingaben_und_gelten_beim_naechsten_Start()
+        Using e As New Einstellungen(), d As New Dialoge
+            d.Weiter = Sub(dlg)
+                           Dim f8 = CType(dlg, Form8)
+                           f8.TextBox4.Text = If(d.Codes.Count = 0, "x", "7")
+                           Dialoge.Klicken(f8.Button1)                 ' Speichern
+                       End Sub
+            Dim f As New Form1
+            f.Show()
+            f.SonstigeToolStripMenuItem.PerformClick()
+            Assert.Equal({"E-E08-BT100"}, d.Codes)
+            Assert.Equal("0007", Einstellungen.Wert("FreigaVerz"))
+            f.Close()
+            Vor_FreigVerz = 0
+            f = New Form1
+            f.Show()
+            Assert.Equal(7S, Vor_FreigVerz)
+            f.Close()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Handbuch_ohne_Reader_meldet_E_E00_P9200()
+        Using d As New Dialoge
+            Dim f As New Form1
+            f.Show()
+            f.HandbuchToolStripMenuItem.PerformClick()
+            Assert.Equal({"E-E00-P9200"}, d.Codes)
+            f.Close()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Registrierung_aus_Form9_wird_vom_Lizenz_Platzhalter_abgelehnt()
+        Using d As New Dialoge
+            Dim Gruppen As New List(Of String)
+            d.Weiter = Sub(dlg)
+                           Dim f9 = TryCast(dlg, Form9)
+                           Dim f60 = TryCast(dlg, Form60)
+                           If f9 IsNot Nothing Then
+                               If Gruppen.Count = 0 Then Dialoge.Klicken(f9.Button1) Else Dialoge.Klicken(f9.Button2)
+                               Gruppen.Add(f9.Label2.Text)
+                           ElseIf f60 IsNot Nothing AndAlso f60.Button1.Visible Then
+                               Dialoge.Klicken(f60.Button1)                     ' weiter zur Serien-Nr.
+                           ElseIf f60 IsNot Nothing AndAlso f60.GroupBox2.Visible Then
+                               For Each t In {f60.TextBox1, f60.TextBox2, f60.TextBox3, f60.TextBox4, f60.TextBox5}
+                                   t.Text = "1234"
+                               Next
+                               Dialoge.Klicken(f60.Button2)
+                           ElseIf f60 IsNot Nothing AndAlso f60.GroupBox4.Visible Then
+                               Gruppen.Add("G04")                               ' Serien-Nr. abgelehnt
+                               Dialoge.Klicken(f60.Button6)
+                           Else
+                               dlg.Close()
+                           End If
+                       End Sub
+            Dim f As New Form1
+            f.Show()
+            f.InfoZumProgrammToolStripMenuItem.PerformClick()
+            Assert.Equal({"Nicht registriert", "G04", "Nicht registriert"}, Gruppen)
+            Assert.False(RegOK)
+            Assert.False(File.Exists(RegDSN))
+            f.Close()
+        End Using
+    End Sub
+
 End Class
