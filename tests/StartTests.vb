@@ -220,4 +220,74 @@ Public Class StartTests
         End Using
     End Sub
 
+    ''' <summary>Form7 or Form6: excludes an entry, tries it a second time, and saves.</summary>
+    Private Shared Sub Ausschliessen(Menue As Func(Of Form1, ToolStripMenuItem), Eintrag As String, d As Dialoge)
+        Dim Schritt = 0
+        d.Weiter = Sub(dlg)
+                       Dim lv = CType(dlg.Controls.Find("ListView1", True)(0), ListView)
+                       Dim Knopf = Function(n As String) CType(dlg.Controls.Find(n, True)(0), Button)
+                       If Schritt < 2 Then
+                           lv.Items.Cast(Of ListViewItem).First(Function(i) i.SubItems.Cast(Of ListViewItem.ListViewSubItem).Any(Function(x) x.Text.Trim() = Eintrag)).Focused = True
+                           GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(lv, {EventArgs.Empty})
+                           Dialoge.Klicken(Knopf("Button1"))       ' ausschließen
+                       Else
+                           Dialoge.Klicken(Knopf("Button3"))       ' Speichern
+                       End If
+                       Schritt += 1
+                   End Sub
+        Dim f As New Form1
+        f.Show()
+        Menue(f).PerformClick()
+        f.Close()
+        d.Weiter = AddressOf Beenden
+    End Sub
+
+    <Fact>
+    Public Sub Signaltyp_Ausschluss_wirkt_beim_Einlesen()
+        Using d As New Dialoge
+            Ausschliessen(Function(f) f.SignaleAusschließenToolStripMenuItem, "Hp_Blocksignal", d)
+            Assert.Equal({"E-E07-BU101"}, d.Codes)
+            Dim Datei = Pfad_PlanEx & "SignalTypAuschl.txt"
+            Try
+                Assert.Equal({"Hp_Blocksignal"}, File.ReadAllLines(Datei).Select(Function(z) z.Trim()))
+                Dim f2 = Hauptfenster(d)
+                Importieren(d, f2, "PEX_Strecke")
+                Assert.Equal(1S, StaZi_Dim)                     ' only the Ks signal is left
+                f2.Close()
+            Finally
+                File.Delete(Datei)
+                PEX100.My.MyProject.Forms.Form21 = Nothing     ' the import keeps its exclusion lists
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Gleisstil_Ausschluss_wirkt_beim_Einlesen()
+        Using d As New Dialoge
+            Ausschliessen(Function(f) f.GleisSplinesAusschließenToolStripMenuItem, "Standardgleis", d)
+            Assert.Equal({"E-E06-BU101"}, d.Codes)
+            Dim Datei = Pfad_PlanEx & "StilAuschl.txt"
+            Try
+                Dim f2 = Hauptfenster(d)
+                Importieren(d, f2, "PEX_Strecke")               ' every track has the excluded style
+                Assert.Equal({"E-E06-BU101", "A-E21-P1206"}, d.Codes)
+            Finally
+                File.Delete(Datei)
+                PEX100.My.MyProject.Forms.Form21 = Nothing     ' the import keeps its exclusion lists
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Grenzwertpruefung_und_Parameter_Zeilen()
+        Dim KzFehl As Boolean
+        P96_GrenzwertPruefung("10", 0, 10, KzFehl) : Assert.False(KzFehl)
+        P96_GrenzwertPruefung("11", 0, 10, KzFehl) : Assert.True(KzFehl)
+        Dim Name As String = Nothing, Wert As String = Nothing
+        P05_ParmSeparieren("VorEEP13  =J", Name, Wert)
+        Assert.Equal({"VorEEP13", "J"}, {Name, Wert})
+        P05_ParmSeparieren("PathEEP   =C:\EEP 13  Rest", Name, Wert)
+        Assert.Equal({"PathEEP", "C:\EEP 13"}, {Name, Wert})
+    End Sub
+
 End Class
