@@ -99,9 +99,10 @@ Public Class Form18
         '   Abbrechen durch X in Form
         If KzClosed = False Then
             ' KzClosed is set only here. The first close from any path, including Load and
-            ' Button3, marks the form-level KzFehler and re-enters Close. That second pass finds
-            ' KzClosed True and lets the close go ahead.
-            KzFehler = True
+            ' Button3, re-enters Close; a close while the check is still open (KzAbbr) stops the
+            ' caller's import as Abbrechen does. That second pass finds KzClosed True and lets the
+            ' close go ahead.
+            If KzAbbr Then C1.KzFehler = True
             KzClosed = True
             Me.Close()
             Exit Sub

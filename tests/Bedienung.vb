@@ -27,10 +27,20 @@ Friend Module Bedienung
     End Function
 
     ''' <summary>Ends a dialog as a user would: the import (Form21) with "Weiter" once it has read
-    ''' the layout, any other with its close box.</summary>
+    ''' the layout, the signal control (Form18) by confirming, any other with its close box.</summary>
     Public Sub Beenden(dlg As Form)
         Dim f21 = TryCast(dlg, Form21)
-        If f21 Is Nothing Then
+        Dim f18 = TryCast(dlg, Form18)
+        If f18 IsNot Nothing Then                   ' signal control: confirm each assumed coding
+            If f18.Button3.Text = "Speichern und beenden" Then
+                Dialoge.Klicken(f18.Button3)
+            ElseIf f18.Button1.Enabled Then
+                Dialoge.Klicken(f18.Button1)
+            Else
+                f18.ListView2.Items(0).Focused = True
+                f18.ListView2.Items(0).Selected = True
+            End If
+        ElseIf f21 Is Nothing Then
             dlg.Close()
         ElseIf f21.Button3.Enabled Then
             Dialoge.Klicken(If(f21.Button2.Enabled, f21.Button2, f21.Button3))

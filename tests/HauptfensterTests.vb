@@ -61,6 +61,7 @@ Public Class HauptfensterTests
             Dim f2 = Hauptfenster(d)
             Importieren(d, f2, "PEX_Kreuzung")
             Assert.Equal(1S, Kreuz_Ind)
+            Assert.Contains("Formsignal_alt", File.ReadAllText(Pfad_PlanEx & "SignalKontrolle.txt"))
             ZeileAnlegen(f2, "3", "4")
             Assert.Equal({"S0003>S0004:12,13,14,15"}, Zeilen(f2))
             f2.Close()

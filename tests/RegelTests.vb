@@ -11,7 +11,7 @@ Public Class RegelTests
         For i = 0 To 2
             StaZi_GleisIndex(i) = Gleis(i) : StaZi_Signal(i) = "S000" & (i + 1) : EEP_GleisTyp(i) = "G"c
         Next
-        StaZi_Ind = 3
+        StaZi_Ind = 3 : StaZi_Dim = 3
         EEP_SignalRiUm(1) = True
         P33_DienstPlanLoeschen(3)                       ' rows 0 to 2 and the spare row the program keeps
         For z = 0 To 3
