@@ -397,7 +397,7 @@ wr:
     ''' True, so existing symbol positions are kept.
     ''' </summary>
     Private Sub P49_KreuzungsAusschRueckgaengig()
-        Krz_Ausschl_Ind -= 1
+        Krz_Ausschl_Ind -= 2                   ' P47 legt je Ausschluss zwei Einträge an (G1-G2, G2-G1)
         Cursor = Cursors.WaitCursor
         P18_KreuzungenErmitteln("R")
         P07_AnlageAnzeigen()
