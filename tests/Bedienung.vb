@@ -19,6 +19,9 @@ Friend Module Bedienung
         For Each Offen In Application.OpenForms.Cast(Of Form).ToList()     ' left open by a failed test
             Offen.Close()
         Next
+        With PEX100.My.MyProject.Forms                  ' dialogs keep their state as on a new start
+            .Form16 = Nothing : .Form18 = Nothing : .Form21 = Nothing
+        End With
         Dim f As New Form1
         f.Show()
         Dim f2 = PEX100.My.MyProject.Forms.Form2

@@ -35,4 +35,44 @@ Public Class KreuzungsTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub Individuelle_Kreuzung_wird_erfasst_gespeichert_und_wieder_geladen()
+        Using e As New Einstellungen("KzKrzErm=I"), d As New Dialoge
+            Dim Erfasst As New List(Of String)
+            d.Weiter = Sub(dlg)
+                           Dim f16 = TryCast(dlg, Form16)
+                           If TypeOf dlg Is Form17 Then
+                               Dialoge.Klicken(CType(dlg, Form17).Button2)     ' Kreuzungen erfassen
+                           ElseIf f16 IsNot Nothing AndAlso Erfasst.Count = 0 Then
+                               Eingeben(f16.TextBox1, "3")                     ' first pass unlocks
+                               Eingeben(f16.TextBox1, "3")
+                               Eingeben(f16.TextBox2, "5")
+                               f16.Button1.PerformClick()
+                               Erfasst.AddRange(f16.ListView1.Items.Cast(Of ListViewItem).Where(Function(i) i.SubItems.Count > 2 AndAlso i.SubItems(1).Text <> "").
+                                                Select(Function(i) i.SubItems(1).Text.Trim() & "/" & i.SubItems(2).Text.Trim()))
+                               Dialoge.Klicken(f16.Button3)
+                           Else
+                               Beenden(dlg)
+                           End If
+                       End Sub
+            Dim f2 = Hauptfenster(d)
+            Importieren(d, f2, "PEX_Strecke")                     ' a layout without crossings
+            f2.IndividuelleKreuzungenBearbeitenToolStripMenuItem.PerformClick()
+            Assert.Equal({"3/5"}, Erfasst)
+            Assert.Equal(1S, Kreuz_Ind)
+            ZeileAnlegen(f2, "1", "2")
+            f2.Button8.PerformClick()
+            Assert.True(File.Exists(PexOrdner() & "Krz/PEX_Strecke.krz"))
+            f2.Close()
+            Kreuz_Ind = 0
+            f2 = PEX100.My.MyProject.Forms.Form2
+            f2.Show()
+            d.Dateien.Enqueue(PexOrdner() & "PEX_Strecke.pex")
+            f2.Button7.PerformClick()
+            Assert.Equal(1S, Kreuz_Ind)
+            Assert.Equal({3, 5}, {Kreuz_GleisId1(0), Kreuz_GleisId2(0)})
+            f2.Close()
+        End Using
+    End Sub
+
 End Class
