@@ -35,13 +35,13 @@ Partial Public Class C1
                 ' Satz Kopieren auf Ausgabetabelle
                 ' -------------------------------------
                 Temp_DiPla_StartSignalInd(CopyZeig) = DiPla_StartSignalInd(RdZeig)
-                Temp_DiPla_ZielSignale(2, CopyZeig) = DiPla_ZielSignale(2, RdZeig)
+                For z As Short = 0 To 2 : Temp_DiPla_ZielSignale(z, CopyZeig) = DiPla_ZielSignale(z, RdZeig) : Next
                 Temp_DiPla_AnzAltZielSig(CopyZeig) = DiPla_AnzAltZielSig(RdZeig)
                 Temp_DiPla_Weg_R(CopyZeig) = DiPla_Weg_R(RdZeig)
-                Temp_DiPla_Weg_I(2, CopyZeig) = DiPla_Weg_I(2, RdZeig)
-                Temp_DiPla_Weg_K(2, CopyZeig) = DiPla_Weg_K(2, RdZeig)
-                Temp_DiPla_Weg_W(2, CopyZeig) = DiPla_Weg_W(2, RdZeig)
-                Temp_DiPla_Weg_O(2, CopyZeig) = DiPla_Weg_O(2, RdZeig)
+                For z As Short = 0 To 2 : Temp_DiPla_Weg_I(z, CopyZeig) = DiPla_Weg_I(z, RdZeig) : Next
+                For z As Short = 0 To 2 : Temp_DiPla_Weg_K(z, CopyZeig) = DiPla_Weg_K(z, RdZeig) : Next
+                For z As Short = 0 To 2 : Temp_DiPla_Weg_W(z, CopyZeig) = DiPla_Weg_W(z, RdZeig) : Next
+                For z As Short = 0 To 2 : Temp_DiPla_Weg_O(z, CopyZeig) = DiPla_Weg_O(z, RdZeig) : Next
                 Temp_DiPla_Auswahl_Art(CopyZeig) = DiPla_Auswahl_Art(RdZeig)
                 Temp_DiPla_Auswahl_Key(CopyZeig) = DiPla_Auswahl_Key(RdZeig)
                 Temp_DiPla_RichtUmkehr(CopyZeig) = DiPla_RichtUmkehr(RdZeig)
@@ -54,9 +54,9 @@ Partial Public Class C1
                 Temp_DiPla_Sigkmh(CopyZeig) = DiPla_Sigkmh(RdZeig)
                 Temp_DiPla_Anmeldung(CopyZeig) = DiPla_Anmeldung(RdZeig)
                 Temp_DiPla_AnmeldSlot(CopyZeig) = DiPla_AnmeldSlot(RdZeig)
-                Temp_DiPla_WegWahlL(2, CopyZeig) = DiPla_WegWahlL(2, RdZeig)
-                Temp_DiPla_WegWahlR(2, CopyZeig) = DiPla_WegWahlR(2, RdZeig)
-                Temp_DiPla_WegWahlM(2, CopyZeig) = DiPla_WegWahlM(2, RdZeig)
+                For z As Short = 0 To 2 : Temp_DiPla_WegWahlL(z, CopyZeig) = DiPla_WegWahlL(z, RdZeig) : Next
+                For z As Short = 0 To 2 : Temp_DiPla_WegWahlR(z, CopyZeig) = DiPla_WegWahlR(z, RdZeig) : Next
+                For z As Short = 0 To 2 : Temp_DiPla_WegWahlM(z, CopyZeig) = DiPla_WegWahlM(z, RdZeig) : Next
                 Temp_DiPla_KzAktiv(CopyZeig) = DiPla_KzAktiv(RdZeig)
                 Temp_DiPla_UrsprZeile(CopyZeig) = DiPla_UrsprZeile(RdZeig)
 
@@ -118,13 +118,13 @@ Partial Public Class C1
         For RdZeig = 0 To CopyZeig - 1
             '-9- Kopieren der gefundenen aktiven Zeile auf aktive Tabelle
             DiPla_StartSignalInd(DiPla_Index) = Temp_DiPla_StartSignalInd(RdZeig)
-            DiPla_ZielSignale(2, DiPla_Index) = Temp_DiPla_ZielSignale(2, RdZeig)
+            For z As Short = 0 To 2 : DiPla_ZielSignale(z, DiPla_Index) = Temp_DiPla_ZielSignale(z, RdZeig) : Next
             DiPla_AnzAltZielSig(DiPla_Index) = Temp_DiPla_AnzAltZielSig(RdZeig)
             DiPla_Weg_R(DiPla_Index) = Temp_DiPla_Weg_R(RdZeig)
-            DiPla_Weg_I(2, DiPla_Index) = Temp_DiPla_Weg_I(2, RdZeig)
-            DiPla_Weg_K(2, DiPla_Index) = Temp_DiPla_Weg_K(2, RdZeig)
-            DiPla_Weg_W(2, DiPla_Index) = Temp_DiPla_Weg_W(2, RdZeig)
-            DiPla_Weg_O(2, DiPla_Index) = Temp_DiPla_Weg_O(2, RdZeig)
+            For z As Short = 0 To 2 : DiPla_Weg_I(z, DiPla_Index) = Temp_DiPla_Weg_I(z, RdZeig) : Next
+            For z As Short = 0 To 2 : DiPla_Weg_K(z, DiPla_Index) = Temp_DiPla_Weg_K(z, RdZeig) : Next
+            For z As Short = 0 To 2 : DiPla_Weg_W(z, DiPla_Index) = Temp_DiPla_Weg_W(z, RdZeig) : Next
+            For z As Short = 0 To 2 : DiPla_Weg_O(z, DiPla_Index) = Temp_DiPla_Weg_O(z, RdZeig) : Next
             DiPla_Auswahl_Art(DiPla_Index) = Temp_DiPla_Auswahl_Art(RdZeig)
             DiPla_Auswahl_Key(DiPla_Index) = Temp_DiPla_Auswahl_Key(RdZeig)
             DiPla_RichtUmkehr(DiPla_Index) = Temp_DiPla_RichtUmkehr(RdZeig)
@@ -137,9 +137,9 @@ Partial Public Class C1
             DiPla_Sigkmh(DiPla_Index) = Temp_DiPla_Sigkmh(RdZeig)
             DiPla_Anmeldung(DiPla_Index) = Temp_DiPla_Anmeldung(RdZeig)
             DiPla_AnmeldSlot(DiPla_Index) = Temp_DiPla_AnmeldSlot(RdZeig)
-            DiPla_WegWahlL(2, DiPla_Index) = Temp_DiPla_WegWahlL(2, RdZeig)
-            DiPla_WegWahlR(2, DiPla_Index) = Temp_DiPla_WegWahlR(2, RdZeig)
-            DiPla_WegWahlM(2, DiPla_Index) = Temp_DiPla_WegWahlM(2, RdZeig)
+            For z As Short = 0 To 2 : DiPla_WegWahlL(z, DiPla_Index) = Temp_DiPla_WegWahlL(z, RdZeig) : Next
+            For z As Short = 0 To 2 : DiPla_WegWahlR(z, DiPla_Index) = Temp_DiPla_WegWahlR(z, RdZeig) : Next
+            For z As Short = 0 To 2 : DiPla_WegWahlM(z, DiPla_Index) = Temp_DiPla_WegWahlM(z, RdZeig) : Next
             DiPla_KzAktiv(DiPla_Index) = Temp_DiPla_KzAktiv(RdZeig)
             DiPla_UrsprZeile(DiPla_Index) = Temp_DiPla_UrsprZeile(RdZeig)
 

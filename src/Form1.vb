@@ -301,7 +301,7 @@ Public Class Form1
         FTab(65) = "E-E21-P2401:Signal auf Weichen-Antrieb!"
 
         FTab(66) = "A-E21-P1812:Fehler in den Gleisverbindungen !"
-        FTab(67) = "E-E21-P5201:Zug-Id & mit dem Namen & ist in Bewegung"
+        FTab(67) = "E-E21-P5202:Zug-Id & mit dem Namen & ist in Bewegung"
 
         FTab(68) = "A-E21-P1402:Signal & und Signal & befinden sich auf dem selben Gleis!"""
 
@@ -378,7 +378,7 @@ Public Class Form1
 
         '                ------------------------------------------------------------------- 65 - 99
 
-        FTab(120) = "E-E00-P1218:Zeile & : Gefahr der Zug-Verriegelung. Export abbrechen (Ja/Nein)?"
+        FTab(120) = "F-E00-P1218:Zeile & : Gefahr der Zug-Verriegelung. Export abbrechen (Ja/Nein)?"
         FTab(121) = "W-E00-P1217:Zeile & Auf die Gefahr einer Zugverriegelung überprüfen. Export wird fortgesetzt!"
         FTab(122) = "E-E00-P1219:Nach User-Entscheid wird Export abgebrochen !"
 
@@ -417,9 +417,9 @@ Public Class Form1
         FTab(143) = "E-E21-P2501:Signal-Konflikt mit Vorsignal eines anderen Gleises!"""
 
         ' Writing index 150 requires FTab to have an upper bound of at least 150.
-        FTab(144) = ""
-        FTab(145) = ""
-        FTab(146) = ""
+        FTab(144) = "E-E16-P1002:Gleis & hat bereits zwei Kreuzungen!"
+        FTab(145) = "A-E00-P1001:Interner Fehler in den Gleisverbindungen GleisID. A & GleisID B &!"
+        FTab(146) = "E-E00-P7301:Zwei Signale verweisen auf dasselbe Partner-Signal &!"
         FTab(147) = ""
         FTab(148) = ""
         FTab(149) = ""

@@ -100,10 +100,19 @@ Public Class HauptfensterTests
             Assert.Equal({"5", "1"}, {f2.ListView1.Items(1).SubItems(7).Text, f2.ListView1.Items(1).SubItems(8).Text})
 
             Wahl = PEX100.My.MyProject.Forms.Form20.Button3
-            ZeileWaehlen(f2, 0)                         ' entfernen
-            Assert.Equal({"S0001>S0002:2,3,4"}, Zeilen(f2))
+            ZeileWaehlen(f2, 1)                         ' entfernen: the row entered first
+            Assert.Equal({"S0002>S0003:4,5,6"}, Zeilen(f2))
             Assert.Empty(d.Codes)
 
+            f2.Button8.PerformClick()                   ' the plan without the removed row
+            f2.Close()
+            f2 = PEX100.My.MyProject.Forms.Form2
+            f2.Show()
+            d.Dateien.Enqueue(PexOrdner() & "PEX_Strecke.pex")
+            f2.Button7.PerformClick()
+            Assert.Equal({"S0002>S0003:4,5,6"}, Zeilen(f2))
+            Assert.Equal(1S, DiPla_Index)
+            Assert.Equal({1S, 2S}, {DiPla_StartSignalInd(0), DiPla_ZielSignale(0, 0)})
             f2.Close()
         End Using
     End Sub
