@@ -486,7 +486,7 @@ Partial Public Class C1
                 Mid(Buffer, 88, 3) = AbPla_SigStHalt(AbPlaEl).ToString("000")
                 Mid(Buffer, 103, 3) = AbPla_SigStFahrt(AbPlaEl).ToString("000")
                 Mid(Buffer, 118, 3) = AbPla_SigA1Fahrt(AbPlaEl).ToString("000")
-                Mid(Buffer, 133, 3) = AbPla_SigA1Fahrt(AbPlaEl).ToString("000")
+                Mid(Buffer, 133, 3) = AbPla_SigA2Fahrt(AbPlaEl).ToString("000")
                 Mid(Buffer, 144, 3) = AbPla_Sigkmh(AbPlaEl).ToString("000")
                 Stw.WriteLine(Trim(Buffer))
 

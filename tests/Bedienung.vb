@@ -66,8 +66,9 @@ Friend Module Bedienung
             Invoke(t, {New ComponentModel.CancelEventArgs()})
     End Sub
 
-    ''' <summary>A timetable row for all trains from signal Start to signal Ziel, without reversal.</summary>
-    Public Sub ZeileAnlegen(f2 As Form2, Start As String, Ziel As String)
+    ''' <summary>A timetable row for all trains from signal Start to signal Ziel (and an alternative
+    ''' target), without reversal.</summary>
+    Public Sub ZeileAnlegen(f2 As Form2, Start As String, Ziel As String, Optional Alternativ As String = Nothing)
         f2.Button2.PerformClick()           ' Alle Züge
         f2.Button6.PerformClick()           ' OK
         f2.Button25.PerformClick()          ' Strecke
@@ -77,6 +78,11 @@ Friend Module Bedienung
         f2.Button12.PerformClick()          ' Ziel
         Eingeben(f2.TextBox2, Ziel)
         f2.Button18.PerformClick()
+        If Alternativ IsNot Nothing Then
+            f2.Button15.PerformClick()      ' Alt. Ziel 1
+            Eingeben(f2.TextBox4, Alternativ)
+            f2.Button20.PerformClick()
+        End If
         f2.Button23.PerformClick()          ' weiter zum Ablaufplan
         f2.RadioButton2.Checked = True      ' keine Richtungs-Umkehr
         f2.Button10.PerformClick()          ' Übernehmen

@@ -2,7 +2,7 @@
 Public Class ImportTests
 
     <Theory>
-    <InlineData(2, "S0001>S0003:2,3,6,7")>
+    <InlineData(2, "S0001>S0002, S0003:2,3")>
     <InlineData(1, "")>
     Public Sub Neueinlesen_stellt_den_gesicherten_Ablaufplan_wieder_her(Knopf As Integer, Erwartet As String)
         Using d As New Dialoge
@@ -15,7 +15,8 @@ Public Class ImportTests
                        End Sub
             Dim f2 = Hauptfenster(d)
             Importieren(d, f2, "PEX_Weiche")
-            ZeileAnlegen(f2, "1", "3")
+            ZeileAnlegen(f2, "1", "2", "3")
+            Dim Stellungen = {AbPla_SigA1Fahrt(0), AbPla_SigA2Fahrt(0)}
             f2.Button8.PerformClick()                               ' speichert auch die .pes
             f2.Close()
 
@@ -27,6 +28,7 @@ Public Class ImportTests
             f2.EEPAnlageBestimmenToolStripMenuItem.PerformClick()
             Assert.Equal({"H-E02-P3401", "F-E02-P0701", "F-E21-BU021"}, d.Codes)
             Assert.Equal(If(Erwartet = "", {}, {Erwartet}), Zeilen(f2))
+            If Erwartet <> "" Then Assert.Equal(Stellungen, {AbPla_SigA1Fahrt(0), AbPla_SigA2Fahrt(0)})
             If Erwartet = "" Then                                   ' the empty plan takes new rows
                 ZeileAnlegen(f2, "1", "2")
                 Assert.Equal({"S0001>S0002:2,3,4"}, Zeilen(f2))

@@ -38,7 +38,8 @@ Public Class KreuzungsTests
     <Fact>
     Public Sub Individuelle_Kreuzung_wird_erfasst_gespeichert_und_wieder_geladen()
         Using e As New Einstellungen("KzKrzErm=I"), d As New Dialoge
-            Dim Erfasst As New List(Of String)
+            Kreuz_Ind = 0                           ' as on a new start: in this mode the import
+            Dim Erfasst As New List(Of String)      ' leaves the crossing table as it finds it
             d.Weiter = Sub(dlg)
                            Dim f16 = TryCast(dlg, Form16)
                            If TypeOf dlg Is Form17 Then
