@@ -66,10 +66,16 @@ Friend Module Bedienung
             Invoke(t, {New ComponentModel.CancelEventArgs()})
     End Sub
 
-    ''' <summary>A timetable row for all trains from signal Start to signal Ziel (and an alternative
-    ''' target), without reversal.</summary>
-    Public Sub ZeileAnlegen(f2 As Form2, Start As String, Ziel As String, Optional Alternativ As String = Nothing)
-        f2.Button2.PerformClick()           ' Alle Züge
+    ''' <summary>A timetable row from signal Start to signal Ziel (and an alternative target), without
+    ''' reversal, for all trains or for the route or train that Auswahl and Eintrag choose.</summary>
+    Public Sub ZeileAnlegen(f2 As Form2, Start As String, Ziel As String, Optional Alternativ As String = Nothing,
+                            Optional Auswahl As Button = Nothing, Optional Eintrag As String = Nothing)
+        If Auswahl Is Nothing Then
+            f2.Button2.PerformClick()       ' Alle Züge
+        Else
+            Auswahl.PerformClick()          ' Route (Button1) or Zug (Button4), then its entry
+            f2.ComboBox1.SelectedIndex = f2.ComboBox1.Items.Cast(Of Object).ToList().FindIndex(Function(i) CStr(i).Contains(Eintrag))
+        End If
         f2.Button6.PerformClick()           ' OK
         f2.Button25.PerformClick()          ' Strecke
         f2.Button11.PerformClick()          ' Start

@@ -182,4 +182,19 @@ Public Class HauptfensterTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub Zeilen_fuer_eine_Route_und_einen_Zug()
+        Using d As New Dialoge
+            Dim f2 = Hauptfenster(d)
+            Importieren(d, f2, "PEX_Strecke")
+            ZeileAnlegen(f2, "1", "2", Auswahl:=f2.Button1, Eintrag:="Personenverkehr")
+            f2.Button26.PerformClick()                  ' Korrigieren: the choice of trains again
+            ZeileAnlegen(f2, "2", "3", Auswahl:=f2.Button4, Eintrag:="RE_1")
+            Assert.Equal({"R", "Z"}, f2.ListView1.Items.Cast(Of ListViewItem).Select(Function(i) i.SubItems(1).Text))
+            Assert.Equal({"Personenverkehr", "RE_1"}, f2.ListView1.Items.Cast(Of ListViewItem).Select(Function(i) i.SubItems(2).Text.Trim()))
+            Assert.Empty(d.Codes)
+            f2.Close()
+        End Using
+    End Sub
+
 End Class
