@@ -1,8 +1,11 @@
 ''' <summary>Export of a saved timetable (Form10) and the automation stage (C3).</summary>
 Public Class ExportTests
 
-    <Fact>
-    Public Sub Export_schreibt_Skripte_Kontakte_und_neue_Anlage()
+    <Theory>
+    <InlineData("PEX_Strecke", "1,2;2,3")>
+    <InlineData("PEX_Weiche", "1,3")>
+    <InlineData("PEX_Kreuzung", "1,2;3,4")>
+    Public Sub Export_schreibt_Skripte_Kontakte_und_neue_Anlage(Anlage As String, Fahrten As String)
         Using d As New Dialoge
             Dim Ende As Integer = -1
             d.Weiter = Sub(dlg)
@@ -15,21 +18,22 @@ Public Class ExportTests
                            End If
                        End Sub
             Dim f2 = Hauptfenster(d)
-            Importieren(d, f2, "PEX_Strecke")
-            ZeileAnlegen(f2, "1", "2")
-            ZeileAnlegen(f2, "2", "3")
+            Importieren(d, f2, Anlage)
+            For Each Fahrt In Fahrten.Split(";"c)
+                ZeileAnlegen(f2, Fahrt.Split(","c)(0), Fahrt.Split(","c)(1))
+            Next
             f2.Button8.PerformClick()
             f2.Button5.PerformClick()                   ' Export
             Assert.Equal(100, Ende)
             Assert.Equal({"H-E02-P3401"}, d.Codes)
-            Dim Lua = Pfad_EEP_Lua.Replace("\", "/") & "PEX_Strecke"
+            Dim Lua = Pfad_EEP_Lua.Replace("\", "/") & Anlage
             For Each Skript In {Lua & "_PlanExVorspann.Lua", Lua & "_PlanExMain.Lua", Lua & "_PlanExFunktionen.Lua",
-                                PexOrdner() & "Lua/PEX_Strecke.pla"}
+                                PexOrdner() & "Lua/" & Anlage & ".pla"}
                 Assert.True(LuaGueltig(Skript), Skript)
             Next
-            Assert.True(File.Exists(PexOrdner() & "Lua/PEX_Strecke.plu"))
-            Assert.Contains(File.ReadAllLines(PexOrdner() & "PEX_Strecke.pex", Text.Encoding.Default), Function(z) z.StartsWith("Kontakt="))
-            Dim Neu = File.ReadAllText(AnlagenOrdner() & "PEX_Strecke_Neu.anl3")
+            Assert.True(File.Exists(PexOrdner() & "Lua/" & Anlage & ".plu"))
+            Assert.Contains(File.ReadAllLines(PexOrdner() & Anlage & ".pex", Text.Encoding.Default), Function(z) z.StartsWith("Kontakt="))
+            Dim Neu = File.ReadAllText(AnlagenOrdner() & Anlage & "_Neu.anl3")
             Assert.Contains("LuaFn=""PlxZugAnmeld(&quot;001&quot;)""", Neu)
             Assert.Contains("LuaFn=""PlxZielFreig(", Neu)
             f2.Close()
