@@ -102,6 +102,7 @@ Partial Class Form16
         Me.TextBox2.Font = New System.Drawing.Font("Arial", 9.75!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.TextBox2.ForeColor = System.Drawing.Color.Blue
         Me.TextBox2.Location = New System.Drawing.Point(105, 237)
+        Me.TextBox2.CausesValidation = False
         Me.TextBox2.Name = "TextBox2"
         Me.TextBox2.Size = New System.Drawing.Size(73, 22)
         Me.TextBox2.TabIndex = 2
@@ -112,6 +113,7 @@ Partial Class Form16
         Me.TextBox1.Font = New System.Drawing.Font("Arial", 9.75!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.TextBox1.ForeColor = System.Drawing.Color.Blue
         Me.TextBox1.Location = New System.Drawing.Point(16, 237)
+        Me.TextBox1.CausesValidation = False
         Me.TextBox1.Name = "TextBox1"
         Me.TextBox1.Size = New System.Drawing.Size(73, 22)
         Me.TextBox1.TabIndex = 1

@@ -76,4 +76,48 @@ Public Class KreuzungsTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub Individuelle_Kreuzung_prueft_die_Gleis_Ids()
+        Using e As New Einstellungen("KzKrzErm=I"), d As New Dialoge
+            Kreuz_Ind = 0
+            Dim Schritt = 0
+            d.Weiter = Sub(dlg)
+                           Dim f16 = TryCast(dlg, Form16)
+                           If TypeOf dlg Is Form17 Then
+                               Dialoge.Klicken(CType(dlg, Form17).Button2)
+                           ElseIf f16 IsNot Nothing Then
+                               Dim Schritte As Action() = {
+                                   Sub() Eingeben(f16.TextBox1, ""),           ' first pass unlocks only
+                                   Sub() Eingeben(f16.TextBox1, ""),
+                                   Sub() Eingeben(f16.TextBox1, "x"),
+                                   Sub() Eingeben(f16.TextBox1, "99"),
+                                   Sub()
+                                       Eingeben(f16.TextBox1, "3")
+                                       Eingeben(f16.TextBox2, "3")
+                                   End Sub,
+                                   Sub()
+                                       Eingeben(f16.TextBox2, "5")
+                                       f16.Button1.PerformClick()
+                                   End Sub,
+                                   Sub()
+                                       Eingeben(f16.TextBox1, "5")
+                                       Eingeben(f16.TextBox2, "3")
+                                       f16.Button1.PerformClick()          ' the same crossing again
+                                   End Sub,
+                                   Sub() f16.Button3.PerformClick()}
+                               If Schritt < Schritte.Length Then f16.BeginInvoke(Schritte(Schritt))
+                               Schritt += 1
+                           Else
+                               Beenden(dlg)
+                           End If
+                       End Sub
+            Dim f2 = Hauptfenster(d)
+            Importieren(d, f2, "PEX_Strecke")
+            f2.IndividuelleKreuzungenBearbeitenToolStripMenuItem.PerformClick()
+            Assert.Equal({"E-E16-TB011", "E-E16-TB012", "E-E16-TB013", "E-E16-TB014", "E-E16-P1001"}, d.Codes)
+            Assert.Equal(1S, Kreuz_Ind)
+            f2.Close()
+        End Using
+    End Sub
+
 End Class

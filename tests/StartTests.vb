@@ -176,10 +176,13 @@ Public Class StartTests
     End Sub
 
     <Fact>
-    Public Sub Handbuch_ohne_Reader_meldet_E_E00_P9200()
+    Public Sub Handbuch_startet_den_Reader_oder_meldet_E_E00_P9200()
         Using d As New Dialoge
             Dim f As New Form1
             f.Show()
+            f.HandbuchToolStripMenuItem.PerformClick()
+            Assert.Equal({"E-E00-P9200"}, d.Codes)
+            Pfad_PDF = "/bin/true"                              ' a reader that is there
             f.HandbuchToolStripMenuItem.PerformClick()
             Assert.Equal({"E-E00-P9200"}, d.Codes)
             f.Close()
