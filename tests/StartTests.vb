@@ -60,8 +60,11 @@ Public Class StartTests
         End Try
     End Sub
 
-    <Fact>
-    Public Sub Mehrere_EEP_Versionen_mit_VersWahl_J_laesst_in_Form5_waehlen()
+    <Theory>
+    <InlineData("J", "wählen")>
+    <InlineData("J", "abbrechen")>
+    <InlineData("N", "")>
+    Public Sub Mehrere_EEP_Versionen_Wahl_in_Form5_oder_Voreinstellung(VersWahl As String, Aktion As String)
         Const Schluessel = "Software\Trend\EEP 14.00\EEXP"
         Dim k13 = Registry.LocalMachine.OpenSubKey("Software\Trend\EEP 13.00\EEXP")
         Dim k = Registry.LocalMachine.CreateSubKey(Schluessel)
@@ -69,20 +72,32 @@ Public Class StartTests
         Registry.CurrentUser.CreateSubKey(Schluessel).SetValue("ANLPath",
             Registry.CurrentUser.OpenSubKey("Software\Trend\EEP 13.00\EEXP").GetValue("ANLPath"))
         Try
-            Using e As New Einstellungen("VersWahl=J"), d As New Dialoge
+            Using e As New Einstellungen("VersWahl=" & VersWahl, "VorEEP13=N", "VorEEP14=J"), d As New Dialoge
                 Dim Versionen As String = Nothing
                 d.Weiter = Sub(dlg)
                                Dim f5 = CType(dlg, Form5)
                                Versionen = String.Join("", {f5.RadioButton1, f5.RadioButton2, f5.RadioButton3, f5.RadioButton4, f5.RadioButton5}.Select(Function(r) If(r.Enabled, "1", "0")))
-                               f5.RadioButton4.Checked = True
-                               Dialoge.Klicken(f5.Button1)
+                               If Aktion = "abbrechen" Then
+                                   f5.Close()
+                               Else
+                                   f5.RadioButton4.Checked = True
+                                   f5.CheckBox1.Checked = True         ' keep the choice
+                                   Dialoge.Klicken(f5.Button1)
+                               End If
                            End Sub
+                Form1.KzWeiter = False
+                EEP_AktVers = 0
                 Dim f As New Form1
-                f.Show()
-                Assert.Equal("00110", Versionen)
-                Assert.Equal(14, EEP_AktVers)
-                Assert.True(f.Visible)
-                f.Close()
+                Record.Exception(Sub() f.Show())
+                If Aktion = "abbrechen" Then
+                    Assert.True(f.IsDisposed)
+                Else
+                    Assert.Equal(If(VersWahl = "J", "00110", Nothing), Versionen)
+                    Assert.Equal(14, EEP_AktVers)
+                    Assert.True(f.Visible)
+                    Assert.Equal("N", Einstellungen.Wert("VersWahl"))
+                    f.Close()
+                End If
             End Using
         Finally
             Registry.LocalMachine.DeleteSubKeyTree(Schluessel)
