@@ -87,4 +87,51 @@ Public Class ImportTests
         End Using
     End Sub
 
+    <Theory>
+    <InlineData("2:Hp 0;3:Hp 1", "A-E18-P1004")>
+    <InlineData("1:Hp 0;2:Hp 1", "")>
+    Public Sub Signalkontrolle_nimmt_eine_neue_Codierung_nach_Pruefung(Codierung As String, Meldung As String)
+        Using d As New Dialoge
+            File.Delete(Application.StartupPath & "/SignalKontrolle.txt")    ' as on a first start
+            SigKon_Ind = 0
+            Dim Schritte As New List(Of Action(Of Form18)) From {
+                Sub(f) f.ListView2.Items(0).Selected = True,
+                Sub(f) f.Button2.PerformClick()}                            ' Neue Zuordnung
+            For Each c In Codierung.Split(";"c)
+                Dim Code = c.Split(":"c)
+                Schritte.Add(Sub(f)
+                                 Eingeben(f.TextBox1, Code(0))
+                                 Eingeben(f.TextBox2, Code(1))
+                                 f.Button4.PerformClick()
+                             End Sub)
+            Next
+            Schritte.Add(Sub(f) f.Button2.PerformClick())                  ' Zuordnung fertig
+            Schritte.Add(Sub(f) f.Button3.PerformClick())                  ' Speichern und beenden
+            Dim Schritt = 0
+            d.Weiter = Sub(dlg)
+                           Dim f18 = TryCast(dlg, Form18)
+                           If f18 Is Nothing Then
+                               Beenden(dlg)
+                           ElseIf Schritt < Schritte.Count Then
+                               If Schritt = 0 Then f18.ListView2.Items(0).Focused = True
+                               Dim a = Schritte(Schritt)
+                               f18.BeginInvoke(New Action(Sub() a(f18)))
+                               Schritt += 1
+                           End If
+                       End Sub
+            Dim f2 = Hauptfenster(d)
+            Importieren(d, f2, "PEX_Kreuzung")
+            If Meldung <> "" Then
+                Assert.Equal({Meldung}, d.Codes)
+                Assert.True(f2.IsDisposed)                          ' the import stops
+            Else
+                Assert.Empty(d.Codes)
+                Dim Kontrolle = File.ReadAllText(Application.StartupPath & "/SignalKontrolle.txt")
+                Assert.Contains("Bauart=N", Kontrolle)
+                Assert.Contains("Geprueft=J", Kontrolle)
+                f2.Close()
+            End If
+        End Using
+    End Sub
+
 End Class
