@@ -308,4 +308,26 @@ Public Class StartTests
         Assert.Equal({"PathEEP", "C:\EEP 13"}, {Name, Wert})
     End Sub
 
+    <Fact>
+    Public Sub Grundstellung_in_Form8_setzt_die_Werte_zurueck_und_loescht_Ausschluesse()
+        Dim Stile = Application.StartupPath & "/StilAuschl.txt"
+        File.WriteAllText(Stile, "1     Standardgleis" & vbLf)
+        Using e As New Einstellungen("FreigaVerz=0007"), d As New Dialoge
+            d.Antwort("F-E08-BU301") = 4                            ' Gleisstil-Ausschlüsse löschen: Ja
+            Dim Schritt = 0
+            d.Weiter = Sub(dlg)
+                           Dim f8 = CType(dlg, Form8)
+                           If Schritt = 0 Then Dialoge.Klicken(f8.Button3) Else Dialoge.Klicken(f8.Button1)
+                           Schritt += 1
+                       End Sub
+            Dim f As New Form1
+            f.Show()
+            f.SonstigeToolStripMenuItem.PerformClick()
+            Assert.Equal({"F-E08-BU301"}, d.Codes)
+            Assert.False(File.Exists(Stile))
+            Assert.Equal("0002", Einstellungen.Wert("FreigaVerz"))
+            f.Close()
+        End Using
+    End Sub
+
 End Class
