@@ -7,6 +7,9 @@ Friend NotInheritable Class Dialoge
     Implements IDisposable
 
     Public ReadOnly Codes As New List(Of String)
+    ''' <summary>Each message's text, with its inserts, and, where asked for, its details.</summary>
+    Public ReadOnly Texte As New List(Of String), Details As New List(Of String)
+    Public DetailsZeigen As Boolean
     ''' <summary>Option button of Form3 to press for a code (4, 5 or 6); else Schließen.</summary>
     Public ReadOnly Antwort As New Dictionary(Of String, Integer)
     ''' <summary>Paths to choose, in turn, in the file dialogs (Mono's own dialog form).</summary>
@@ -26,7 +29,14 @@ Friend NotInheritable Class Dialoge
         If f Is Nothing Then Exit Sub
         Dim m = TryCast(f, Form3)
         If m IsNot Nothing Then
-            If m IsNot Offen Then Codes.Add(m.TextBox1.Text)
+            If m IsNot Offen Then
+                Codes.Add(m.TextBox1.Text)
+                Texte.Add(m.TextBox2.Text)
+                If DetailsZeigen AndAlso m.Button1.Enabled Then
+                    m.Button1.PerformClick()
+                    Details.Add(m.TextBox2.Text)
+                End If
+            End If
             Offen = Nothing
             Dim k As Integer, b As Button = Nothing
             If Antwort.TryGetValue(m.TextBox1.Text, k) Then b = CType(m.Controls.Find("Button" & k, True)(0), Button)

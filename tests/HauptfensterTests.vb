@@ -134,6 +134,7 @@ Public Class HauptfensterTests
             Eingeben(f2.TextBox2, "1")
             f2.Button18.PerformClick()
             Assert.Equal({"E-E02-P2301", "E-E02-P2302", "E-E02-BU181"}, d.Codes)
+            Assert.Equal("Signal  [9]  nicht bekannt!", d.Texte(1).Trim())
             f2.Close()
         End Using
     End Sub

@@ -112,11 +112,13 @@ Public Class StartTests
         Try
             Using e As New Einstellungen("ChkUpdat=J"), d As New Dialoge
                 d.Antwort("H-E01-P0201") = 7                    ' Meldung künftig ausschließen
+                d.DetailsZeigen = True
                 Dim f As New Form1
                 f.Show()
                 Assert.True(f.Visible)
                 Assert.Equal({"H-E01-P0201"}, d.Codes)
                 Assert.Equal({"H-E01-P0201"}, File.ReadAllLines(Pfad_PlanEx & "MeldAusschl.txt"))
+                Assert.Equal("Die Update-Seite ist nicht erreichbar. Das Programm läuft ohne Update-Prüfung weiter.", d.Details.Single())
                 f.Close()
                 f = New Form1
                 f.Show()
