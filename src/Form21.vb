@@ -477,8 +477,8 @@ Partial Public Class Form21
 
         P55_SignalStellungenPruefen() 'Prüfung ob Signale ihre Zuläufe frei reserviert haben
 
-        ' Second error check after all passes. It disables both buttons and closes the form, which
-        ' is still inside Load at this point.
+        ' Second error check after all passes. It disables both buttons; Load, which runs this,
+        ' then closes the form.
         If KzFehler Or C1.KzFehler Then
             Label4.Text = "Schwerwieende Fehler"
             EEP_Ind = 0
