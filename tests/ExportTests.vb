@@ -28,7 +28,7 @@ Public Class ExportTests
             Assert.Equal({"H-E02-P3401"}, d.Codes)
             Dim Lua = Pfad_EEP_Lua.Replace("\", "/") & Anlage
             For Each Skript In {Lua & "_PlanExVorspann.Lua", Lua & "_PlanExMain.Lua", Lua & "_PlanExFunktionen.Lua",
-                                PexOrdner() & "Lua/" & Anlage & ".pla"}
+                                PexOrdner() & "Lua/" & Anlage & ".pla", AnlagenOrdner() & Anlage & "_Neu.Lua"}
                 Assert.True(LuaGueltig(Skript), Skript)
             Next
             Assert.True(File.Exists(PexOrdner() & "Lua/" & Anlage & ".plu"))
