@@ -62,8 +62,12 @@ Friend Module Bedienung
     ''' <summary>Types into a field and leaves it, so its Validating handler runs.</summary>
     Public Sub Eingeben(t As TextBox, s As String)
         t.Text = s
-        GetType(Control).GetMethod("OnValidating", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).
-            Invoke(t, {New ComponentModel.CancelEventArgs()})
+        Ereignis(t, "OnValidating", New ComponentModel.CancelEventArgs())
+    End Sub
+
+    ''' <summary>Raises a control's event as the user's input would (e.g. "OnClick").</summary>
+    Public Sub Ereignis(c As Control, Methode As String, e As EventArgs)
+        GetType(Control).GetMethod(Methode, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, {e})
     End Sub
 
     ''' <summary>A timetable row from signal Start to signal Ziel (and an alternative target), without
@@ -103,8 +107,7 @@ Friend Module Bedienung
     ''' <summary>Clicks a timetable row, which opens Form20 with its choices.</summary>
     Public Sub ZeileWaehlen(f2 As Form2, Zeile As Integer)
         f2.ListView1.Items(Zeile).Focused = True
-        GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).
-            Invoke(f2.ListView1, {EventArgs.Empty})
+        Ereignis(f2.ListView1, "OnClick", EventArgs.Empty)
     End Sub
 
 End Module

@@ -48,7 +48,7 @@ Public Class ImportTests
                            ElseIf f13 IsNot Nothing AndAlso Details Is Nothing Then
                                Zeilen = f13.ListView1.Items.Cast(Of ListViewItem).Select(Function(i) i.SubItems(5).Text).ToArray()
                                f13.ListView1.Items(0).Focused = True
-                               GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f13.ListView1, {EventArgs.Empty})
+                               Ereignis(f13.ListView1, "OnClick", EventArgs.Empty)
                                f13.Button1.PerformClick()               ' Details
                                Details = f13.TextBox1.Text
                                f13.Close()

@@ -18,12 +18,8 @@ Public Class KreuzungsTests
             Assert.Equal(1S, Kreuz_Ind)
             f2.KreuzungsAnzeigeEinToolStripMenuItem.PerformClick()
             Dim x = CInt((Kreuz_SymPosLOX(0) + Kreuz_SymPosRUX(0)) / 2), y = CInt((Kreuz_SymPosLOY(0) + Kreuz_SymPosRUY(0)) / 2)
-            Dim Maus = Sub(Name As String)
-                           GetType(Control).GetMethod(Name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).
-                               Invoke(f2.PictureBox1, {New MouseEventArgs(MouseButtons.Left, 1, x, y, 0)})
-                       End Sub
-            Maus("OnMouseMove")
-            Maus("OnMouseDown")
+            Ereignis(f2.PictureBox1, "OnMouseMove", New MouseEventArgs(MouseButtons.None, 0, x, y, 0))
+            Ereignis(f2.PictureBox1, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, x, y, 0))
             Assert.Contains("Gleis-ID 3 / Gleis-ID 14", Gezeigt)
             Assert.Equal(0S, Kreuz_Ind)
             f2.KreuzungsAnzeigeEinToolStripMenuItem.PerformClick()

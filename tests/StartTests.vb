@@ -248,7 +248,7 @@ Public Class StartTests
                        Dim Knopf = Function(n As String) CType(dlg.Controls.Find(n, True)(0), Button)
                        If Schritt < 2 Then
                            lv.Items.Cast(Of ListViewItem).First(Function(i) i.SubItems.Cast(Of ListViewItem.ListViewSubItem).Any(Function(x) x.Text.Trim() = Eintrag)).Focused = True
-                           GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(lv, {EventArgs.Empty})
+                           Ereignis(lv, "OnClick", EventArgs.Empty)
                            Dialoge.Klicken(Knopf("Button1"))       ' ausschließen
                        Else
                            Dialoge.Klicken(Knopf("Button3"))       ' Speichern
