@@ -4,14 +4,8 @@
 ''' </summary>
 Public Class Form17
 
-    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
-        KzKeineKrz = True
-        P94_ParameterSpeichern()
-        Me.Close()
-    End Sub
-
-    Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
-        KzKeineKrz = False
+    Private Sub Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click, Button2.Click
+        KzKeineKrz = sender Is Button1          '   Ja: keine Kreuzungen
         P94_ParameterSpeichern()
         Me.Close()
     End Sub

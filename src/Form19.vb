@@ -41,42 +41,23 @@ Public Class Form19
         ' The row is parked in the spare slot Next_AbPla_Index, the rows between move up or down
         ' by one, and the row is put back at its new place.
         If z - 1 > Aktu_AbPla_Index Then ziel = z - 1S Else ziel = z
-        P01_ZeileKopieren(Aktu_AbPla_Index, Next_AbPla_Index)
+        Form2.P51A_AblaufplanZeileKopieren(Aktu_AbPla_Index, Next_AbPla_Index)
         If ziel > Aktu_AbPla_Index Then
             For i As Short = Aktu_AbPla_Index To ziel - 1S
-                P01_ZeileKopieren(i + 1S, i)
+                Form2.P51A_AblaufplanZeileKopieren(i + 1S, i)
             Next
         Else
             For i As Short = Aktu_AbPla_Index To ziel + 1S Step -1
-                P01_ZeileKopieren(i - 1S, i)
+                Form2.P51A_AblaufplanZeileKopieren(i - 1S, i)
             Next
         End If
-        P01_ZeileKopieren(Next_AbPla_Index, ziel)
+        Form2.P51A_AblaufplanZeileKopieren(Next_AbPla_Index, ziel)
         Form2.P51_AblaufplanZeileLoeschen(Next_AbPla_Index)
         Me.Close()
     End Sub
 
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
         Me.Close()
-    End Sub
-
-    Private Sub P01_ZeileKopieren(ByVal q As Short, ByVal z As Short)
-        AbPla_Auswahl_Art(z) = AbPla_Auswahl_Art(q)
-        AbPla_Auswahl_Key(z) = AbPla_Auswahl_Key(q)
-        AbPla_StartSig(z) = AbPla_StartSig(q)
-        AbPla_ZielSig(z) = AbPla_ZielSig(q)
-        AbPla_SigStHalt(z) = AbPla_SigStHalt(q)
-        AbPla_SigStFahrt(z) = AbPla_SigStFahrt(q)
-        AbPla_SigA1Fahrt(z) = AbPla_SigA1Fahrt(q)
-        AbPla_SigA2Fahrt(z) = AbPla_SigA2Fahrt(q)
-        AbPla_Sigkmh(z) = AbPla_Sigkmh(q)
-        AbPla_RichtUmkehr(z) = AbPla_RichtUmkehr(q)
-        AbPla_Verzoegerung(z) = AbPla_Verzoegerung(q)
-        AbPla_Prioritaet(z) = AbPla_Prioritaet(q)
-        AbPla_KzStdVerbind(z) = AbPla_KzStdVerbind(q)
-        AbPla_TeiltartZiel(z) = AbPla_TeiltartZiel(q)
-        AbPla_WeichenStr(z) = AbPla_WeichenStr(q)
-        AbPla_DiPlaZeilen(z) = AbPla_DiPlaZeilen(q)
     End Sub
 
 End Class

@@ -432,22 +432,7 @@ wr:
             ' Rows after ax move down by one. The last pass reads slot Next_AbPla_Index, so the
             ' arrays must extend one slot past the last used row.
             For i As Short = ax To Next_AbPla_Index - 1
-                AbPla_Auswahl_Art(i) = AbPla_Auswahl_Art(i + 1)
-                AbPla_Auswahl_Key(i) = AbPla_Auswahl_Key(i + 1)
-                AbPla_StartSig(i) = AbPla_StartSig(i + 1)
-                AbPla_ZielSig(i) = AbPla_ZielSig(i + 1)
-                AbPla_SigStHalt(i) = AbPla_SigStHalt(i + 1)
-                AbPla_SigStFahrt(i) = AbPla_SigStFahrt(i + 1)
-                AbPla_SigA1Fahrt(i) = AbPla_SigA1Fahrt(i + 1)
-                AbPla_SigA2Fahrt(i) = AbPla_SigA2Fahrt(i + 1)
-                AbPla_Sigkmh(i) = AbPla_Sigkmh(i + 1)
-                AbPla_RichtUmkehr(i) = AbPla_RichtUmkehr(i + 1)
-                AbPla_Verzoegerung(i) = AbPla_Verzoegerung(i + 1)
-                AbPla_Prioritaet(i) = AbPla_Prioritaet(i + 1)
-                AbPla_KzStdVerbind(i) = AbPla_KzStdVerbind(i + 1)
-                AbPla_TeiltartZiel(i) = AbPla_TeiltartZiel(i + 1)
-                AbPla_WeichenStr(i) = AbPla_WeichenStr(i + 1)
-                AbPla_DiPlaZeilen(i) = AbPla_DiPlaZeilen(i + 1)
+                P51A_AblaufplanZeileKopieren(i + 1S, i)
             Next i
             ' After the shift, the last row is a duplicate and is cleared.
             P51_AblaufplanZeileLoeschen(Next_AbPla_Index - 1)
@@ -477,6 +462,28 @@ lp:     Next_AbPla_Index -= 1
         AbPla_WeichenStr(x) = Nothing
         AbPla_DiPlaZeilen(x) = Nothing
         KzVeraendert = True
+    End Sub
+
+    ''' <summary>
+    ''' Copies timetable row q onto row z, all fields.
+    ''' </summary>
+    Public Shared Sub P51A_AblaufplanZeileKopieren(ByVal q As Short, ByVal z As Short)
+        AbPla_Auswahl_Art(z) = AbPla_Auswahl_Art(q)
+        AbPla_Auswahl_Key(z) = AbPla_Auswahl_Key(q)
+        AbPla_StartSig(z) = AbPla_StartSig(q)
+        AbPla_ZielSig(z) = AbPla_ZielSig(q)
+        AbPla_SigStHalt(z) = AbPla_SigStHalt(q)
+        AbPla_SigStFahrt(z) = AbPla_SigStFahrt(q)
+        AbPla_SigA1Fahrt(z) = AbPla_SigA1Fahrt(q)
+        AbPla_SigA2Fahrt(z) = AbPla_SigA2Fahrt(q)
+        AbPla_Sigkmh(z) = AbPla_Sigkmh(q)
+        AbPla_RichtUmkehr(z) = AbPla_RichtUmkehr(q)
+        AbPla_Verzoegerung(z) = AbPla_Verzoegerung(q)
+        AbPla_Prioritaet(z) = AbPla_Prioritaet(q)
+        AbPla_KzStdVerbind(z) = AbPla_KzStdVerbind(q)
+        AbPla_TeiltartZiel(z) = AbPla_TeiltartZiel(q)
+        AbPla_WeichenStr(z) = AbPla_WeichenStr(q)
+        AbPla_DiPlaZeilen(z) = AbPla_DiPlaZeilen(q)
     End Sub
 #End Region
 End Class
