@@ -17,7 +17,7 @@ stubs/licence/build.sh "$out"
 stubs/backslash-links.sh "$out"
 # each run starts from the program's shipped data, without files an earlier run wrote
 rm -rf "$out"/Anlagen_100/* "$out"/TempFile/* "$out"/*.txt "$out/Einstellungen"
-mkdir -p "$out"/Anlagen_100/Lua "$out"/Anlagen_100/Krz "$out"/Anlagen_100/Pes
+mkdir -p "$out"/Anlagen_100/Lua "$out"/Anlagen_100/Krz "$out"/Anlagen_100/Pes "$out"/TempFile
 cp -r src/Einstellungen "$out/"
 rm -rf "$work"
 export MONO_REGISTRY_PATH="$work/registry" HOME="$work/home" LANG=de_DE.UTF-8 MONO_IOMAP=all

@@ -30,11 +30,15 @@ Friend Module Bedienung
     End Function
 
     ''' <summary>Ends a dialog as a user would: the import (Form21) with "Weiter" once it has read
-    ''' the layout, the signal control (Form18) by confirming, any other with its close box.</summary>
+    ''' the layout, the signal control (Form18) by confirming, the export (Form10) once it has
+    ''' finished, any other with its close box.</summary>
     Public Sub Beenden(dlg As Form)
         Dim f21 = TryCast(dlg, Form21)
         Dim f18 = TryCast(dlg, Form18)
-        If f18 IsNot Nothing Then                   ' signal control: confirm each assumed coding
+        Dim f10 = TryCast(dlg, Form10)
+        If f10 IsNot Nothing Then                   ' export: close once it has finished
+            If f10.Button3.Enabled Then Dialoge.Klicken(f10.Button3)
+        ElseIf f18 IsNot Nothing Then                   ' signal control: confirm each assumed coding
             If f18.Button3.Text = "Speichern und beenden" Then
                 Dialoge.Klicken(f18.Button3)
             ElseIf f18.Button1.Enabled Then

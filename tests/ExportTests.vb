@@ -7,16 +7,6 @@ Public Class ExportTests
     <InlineData("PEX_Kreuzung", "1,2;3,4")>
     Public Sub Export_schreibt_Skripte_Kontakte_und_neue_Anlage(Anlage As String, Fahrten As String)
         Using d As New Dialoge
-            Dim Ende As Integer = -1
-            d.Weiter = Sub(dlg)
-                           Dim f10 = TryCast(dlg, Form10)
-                           If f10 Is Nothing Then
-                               Beenden(dlg)
-                           ElseIf f10.Button3.Enabled Then
-                               Ende = f10.ProgressBar1.Value
-                               Dialoge.Klicken(f10.Button3)
-                           End If
-                       End Sub
             Dim f2 = Hauptfenster(d)
             Importieren(d, f2, Anlage)
             For Each Fahrt In Fahrten.Split(";"c)
@@ -24,7 +14,7 @@ Public Class ExportTests
             Next
             f2.Button8.PerformClick()
             f2.Button5.PerformClick()                   ' Export
-            Assert.Equal(100, Ende)
+            Assert.Equal(100, PEX100.My.MyProject.Forms.Form10.ProgressBar1.Value)
             Assert.Equal({"H-E02-P3401"}, d.Codes)
             Dim Lua = Pfad_EEP_Lua.Replace("\", "/") & Anlage
             For Each Skript In {Lua & "_PlanExVorspann.Lua", Lua & "_PlanExMain.Lua", Lua & "_PlanExFunktionen.Lua",
@@ -50,14 +40,6 @@ Public Class ExportTests
     <Fact>
     Public Sub Export_nach_Aenderung_der_Anlage_endet_mit_A_E00_C0301()
         Using d As New Dialoge
-            d.Weiter = Sub(dlg)
-                           Dim f10 = TryCast(dlg, Form10)
-                           If f10 Is Nothing Then
-                               Beenden(dlg)
-                           ElseIf f10.Button3.Enabled Then
-                               Dialoge.Klicken(f10.Button3)
-                           End If
-                       End Sub
             Dim f2 = Hauptfenster(d)
             Importieren(d, f2, "PEX_Weiche")
             ZeileAnlegen(f2, "1", "3")
