@@ -145,7 +145,7 @@ Public Class Form16
 
     End Sub
 
-    Private Sub TextBox1_Enter(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub TextBox1_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox1.Enter
         Dim txB As TextBox = CType(sender, TextBox)
         txB.CausesValidation = True ' Validierung Textbox wird erzwungen
     End Sub
@@ -204,9 +204,15 @@ Err16:
 
     End Sub
 
-    Private Sub TextBox2_Enter(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub TextBox2_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox2.Enter
         Dim txB As TextBox = CType(sender, TextBox)
         txB.CausesValidation = True ' Validierung Textbox wird erzwungen
+    End Sub
+
+    ' Mono validates every field whose CausesValidation is True when the window closes: a field
+    ' checked on leaving it is not checked again then.
+    Private Sub TextBox1_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox1.Validated, TextBox2.Validated
+        CType(sender, TextBox).CausesValidation = False
     End Sub
 
     Private Sub TextBox2_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles TextBox2.Validating

@@ -853,6 +853,20 @@ Partial Public Class Form2
 #Region "TextBox_ Ereignisse"
 
     '***************************************************************************************************************
+    '* TB1/2/4/5_TextBox - Eingabefeld Signal-ID betreten
+    '***************************************************************************************************************
+    Private Sub TextBox1_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox1.Enter, TextBox2.Enter, TextBox4.Enter, TextBox5.Enter
+        Dim txB As TextBox = CType(sender, TextBox)
+        txB.CausesValidation = True ' Validierung Textbox wird erzwungen
+    End Sub 'TextBox1_Enter
+
+    ' Mono validates every field whose CausesValidation is True when the window closes: a field
+    ' checked on leaving it is not checked again then.
+    Private Sub TextBox1_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox1.Validated, TextBox2.Validated, TextBox4.Validated, TextBox5.Validated
+        CType(sender, TextBox).CausesValidation = False
+    End Sub 'TextBox1_Validated
+
+    '***************************************************************************************************************
     '* TB1_TextBox - Eingabefeld Startsignal-ID anklicken
     '***************************************************************************************************************
     Private Sub TextBox1_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles TextBox1.MouseClick

@@ -63,10 +63,13 @@ Friend Module Bedienung
         f2.EEPAnlageBestimmenToolStripMenuItem.PerformClick()
     End Sub
 
-    ''' <summary>Types into a field and leaves it, so its Validating handler runs.</summary>
-    Public Sub Eingeben(t As TextBox, s As String)
+    ''' <summary>Enters a field, types into it and leaves it for the next control, as Tab does, or
+    ''' for the control Nach, as a click there does.</summary>
+    Public Sub Eingeben(t As TextBox, s As String, Optional Nach As Control = Nothing)
+        Assert.True(t.Focus(), t.Name)
         t.Text = s
-        Ereignis(t, "OnValidating", New ComponentModel.CancelEventArgs())
+        If Nach Is Nothing Then t.FindForm().SelectNextControl(t, True, True, True, True) Else Nach.Focus()
+        Assert.False(t.Focused, t.Name)
     End Sub
 
     ''' <summary>Raises a control's event as the user's input would (e.g. "OnClick").</summary>
