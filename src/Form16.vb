@@ -148,6 +148,7 @@ Public Class Form16
     Private Sub TextBox1_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox1.Enter
         Dim txB As TextBox = CType(sender, TextBox)
         txB.CausesValidation = True ' Validierung Textbox wird erzwungen
+        TextBox2.CausesValidation = True ' Mono: auch beim Wechsel in das andere Feld
     End Sub
 
     Private Sub TextBox1_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles TextBox1.Validating
@@ -206,13 +207,16 @@ Err16:
 
     Private Sub TextBox2_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox2.Enter
         Dim txB As TextBox = CType(sender, TextBox)
-        txB.CausesValidation = True ' Validierung Textbox wird erzwungen
+        ' Mono moves the focus here even when the check of Gleis-Id 1 has just locked the field
+        txB.CausesValidation = txB.Enabled ' Validierung Textbox wird erzwungen
+        TextBox1.CausesValidation = True ' Mono: auch beim Wechsel in das andere Feld
     End Sub
 
-    ' Mono validates every field whose CausesValidation is True when the window closes: a field
-    ' checked on leaving it is not checked again then.
+    ' Mono validates a field left for a control whose CausesValidation is True, and on closing
+    ' every such field: both fields cause validation from entering one until it is checked.
     Private Sub TextBox1_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox1.Validated, TextBox2.Validated
-        CType(sender, TextBox).CausesValidation = False
+        TextBox1.CausesValidation = False
+        TextBox2.CausesValidation = False
     End Sub
 
     Private Sub TextBox2_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles TextBox2.Validating

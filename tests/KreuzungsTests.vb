@@ -86,7 +86,8 @@ Public Class KreuzungsTests
                                    Sub() Eingeben(f16.TextBox1, ""),           ' first pass unlocks only
                                    Sub() Eingeben(f16.TextBox1, "", f16.ListView1),     ' to the list, not into Gleis-Id 2
                                    Sub() Eingeben(f16.TextBox1, "x", f16.ListView1),
-                                   Sub() Eingeben(f16.TextBox1, "99", f16.ListView1),
+                                   Sub() Eingeben(f16.TextBox1, "3", f16.ListView1),
+                                   Sub() Eingeben(f16.TextBox1, "99"),         ' Tab into Gleis-Id 2
                                    Sub()
                                        Eingeben(f16.TextBox1, "3")
                                        Eingeben(f16.TextBox2, "3")
