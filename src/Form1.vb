@@ -758,7 +758,8 @@ Str_300:
     Private Sub LorvivansHomepageToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles LorvivansHomepageToolStripMenuItem.Click
         '   -----------------------------------------------------------------------------
         '   Aufruf    22.07.2013
-        System.Diagnostics.Process.Start(Pfad_FM)
+        ' Mono's runtime does not start xdg-open for a web address itself
+        If Environment.OSVersion.Platform = PlatformID.Unix Then Process.Start("xdg-open", Pfad_FM) Else System.Diagnostics.Process.Start(Pfad_FM)
 
     End Sub
     '   ---------------------------------------------------------------------------------  
@@ -768,7 +769,7 @@ Str_300:
 
             ' Pfad_PDF is started as the program, with the manual path as its argument. Only the
             ' program file is checked for existence.
-            System.Diagnostics.Process.Start(Pfad_PDF, Pfad_PlanEx & "PlanEx_Easy10.pdf")
+            System.Diagnostics.Process.Start(Pfad_PDF, (Pfad_PlanEx & "PlanEx_Easy10.pdf").Replace("\"c, IO.Path.DirectorySeparatorChar))
         Else
             C1.P92_TextHandbuchReaderFehlt()
         End If

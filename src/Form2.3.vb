@@ -626,7 +626,7 @@ Partial Public Class Form2
         If System.IO.File.Exists(Pfad_PDF) Then
             ' Pfad_PDF is the reader program. The manual is passed to it as an argument, and only
             ' the reader's existence is checked.
-            System.Diagnostics.Process.Start(Pfad_PDF, Pfad_PlanEx & "PlanEx_Easy10.pdf")
+            System.Diagnostics.Process.Start(Pfad_PDF, (Pfad_PlanEx & "PlanEx_Easy10.pdf").Replace("\"c, IO.Path.DirectorySeparatorChar))
         Else
             P92_TextHandbuchReaderFehlt()
         End If

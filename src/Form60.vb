@@ -125,7 +125,7 @@ Public Class Form60
 
         ' --- Shop konfigurieren + Server mit A/N + Serial-Nr. aufrufen
         ServerParm = Pfad_Reg & "/PlanEx300/" & "?rc=" & AN     ' Parameter für Reservierungs-Server
-        Process.Start(ServerParm)
+        If Environment.OSVersion.Platform = PlatformID.Unix Then Process.Start("xdg-open", ServerParm) Else Process.Start(ServerParm)
         MessageBox.Show("Process finished.")
 
         ' --- Einblendung Gruppe 9

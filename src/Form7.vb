@@ -52,7 +52,7 @@ Public Class Form7
                 Call P98_FehlerBehandlungGrundstellen()
                 Fehl_Art = "E"c
                 Fehl_Code = "E-E07-BU101"
-                Fehl_Inserts(1) = SignalName
+                Fehl_Inserts(0) = SignalName
                 Call P99_FehlerBehandlung()
                 GoTo Button1_Ende
             End If

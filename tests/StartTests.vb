@@ -199,12 +199,44 @@ Public Class StartTests
             f.Show()
             f.HandbuchToolStripMenuItem.PerformClick()
             Assert.Equal({"E-E00-P9200"}, d.Codes)
-            Pfad_PDF = "/bin/true"                              ' a reader that is there
+            Pfad_PDF = Aufnehmer()                              ' a reader that is there
             f.HandbuchToolStripMenuItem.PerformClick()
             Assert.Equal({"E-E00-P9200"}, d.Codes)
+            Assert.True(File.Exists(Aufgenommen()))             ' the manual it gets
             f.Close()
         End Using
     End Sub
+
+    <Fact>
+    Public Sub Homepage_geht_an_den_Browser_und_das_Programm_laeuft_weiter()
+        Using d As New Dialoge
+            Dim f As New Form1
+            f.Show()
+            Environment.SetEnvironmentVariable("BROWSER", Aufnehmer())     ' xdg-open's browser
+            f.LorvivansHomepageToolStripMenuItem.PerformClick()
+            Assert.Equal(Einstellungen.Wert("PathFM"), Aufgenommen())
+            Assert.True(f.Visible)
+            f.Close()
+        End Using
+    End Sub
+
+    Private Shared ReadOnly Aufnahme As String = Path.GetTempPath() & "pex100_aufnahme"
+
+    ''' <summary>A program that notes its argument, as a reader or a browser would open it.</summary>
+    Private Shared Function Aufnehmer() As String
+        File.Delete(Aufnahme)
+        File.WriteAllText(Aufnahme & ".sh", "#!/bin/sh" & vbLf & "echo ""$1"" > " & Aufnahme & vbLf)
+        Process.Start("chmod", "+x " & Aufnahme & ".sh").WaitForExit()
+        Return Aufnahme & ".sh"
+    End Function
+
+    Private Shared Function Aufgenommen() As String
+        For i = 1 To 50
+            If File.Exists(Aufnahme) AndAlso File.ReadAllText(Aufnahme) <> "" Then Return File.ReadAllText(Aufnahme).Trim()
+            Threading.Thread.Sleep(100)
+        Next
+        Return Nothing
+    End Function
 
     <Fact>
     Public Sub Registrierung_aus_Form9_wird_vom_Lizenz_Platzhalter_abgelehnt()
@@ -269,6 +301,7 @@ Public Class StartTests
             Assert.Equal({"E-E07-BU101"}, d.Codes)
             Dim Datei = Pfad_PlanEx & "SignalTypAuschl.txt"
             Try
+                Assert.Contains("Signal-Typ  [Hp_Blocksignal]  ist", d.Texte(0))
                 Assert.Equal({"Hp_Blocksignal"}, File.ReadAllLines(Datei).Select(Function(z) z.Trim()))
                 Dim f2 = Hauptfenster(d)
                 Importieren(d, f2, "PEX_Strecke")
