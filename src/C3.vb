@@ -1851,8 +1851,8 @@ Suche4:
 
         Dim i As Short
 
-        For i = 1 To EEP_RoutenAnz
-            If RTrim(n) = RTrim(EEP_RoutenName(i)) Then
+        For i = 1 To Anl_Rou_Ind
+            If RTrim(n) = RTrim(Anl_Routen(i)) Then
                 EEP_RoutenNummer = i.ToString
                 Exit Sub
             End If

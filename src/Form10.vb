@@ -55,6 +55,7 @@ Partial Public Class Form10
 
         ' Earlier generated contacts are removed before the generators below create new ones.
         P71_GenerierteKontakteEntfernen()
+        System.IO.File.Delete(Pfad_PlanEx & "TempFile\Kontakte.txt")    ' P68 collects this export's contacts anew
 
         ' Cleared before the table steps, so the check below only sees errors raised during this
         ' run.

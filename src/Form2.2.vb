@@ -85,6 +85,7 @@ Partial Public Class Form2
         P02_GroupBox1Grundstellen()
         ' Form10 is modal, so the flags below are reset only after it closes.
         Form10.ShowDialog()
+        Form10.Dispose()                                                    'nächster Export mit neuer Form10 (leere Arbeitstabellen)
         KzVeraendert = False
         KzStart = True
         B06_Button(False)

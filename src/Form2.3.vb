@@ -505,6 +505,7 @@ Partial Public Class Form2
         KreuzungsAnzeigeAusToolStripMenuItem.Image = KreuzAnz_Ein
         '
         KreuzAnz = False
+        Button5_Click(sender, e)                                            'Export wie Button "Export"
 
     End Sub
 

@@ -29,6 +29,9 @@ Friend Module Bedienung
         Return f2
     End Function
 
+    ''' <summary>The export dialog's last status text, as it stood when it was closed.</summary>
+    Public Exportstand As String
+
     ''' <summary>Ends a dialog as a user would: the import (Form21) with "Weiter" once it has read
     ''' the layout, the signal control (Form18) by confirming, the export (Form10) once it has
     ''' finished, any other with its close box.</summary>
@@ -37,6 +40,7 @@ Friend Module Bedienung
         Dim f18 = TryCast(dlg, Form18)
         Dim f10 = TryCast(dlg, Form10)
         If f10 IsNot Nothing Then                   ' export: close once it has finished
+            Exportstand = f10.Label5.Text
             If f10.Button3.Enabled Then Dialoge.Klicken(f10.Button3)
         ElseIf f18 IsNot Nothing Then                   ' signal control: confirm each assumed coding
             If f18.Button3.Text = "Speichern und beenden" Then

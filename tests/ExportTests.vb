@@ -14,7 +14,7 @@ Public Class ExportTests
             Next
             f2.Button8.PerformClick()
             f2.Button5.PerformClick()                   ' Export
-            Assert.Equal(100, PEX100.My.MyProject.Forms.Form10.ProgressBar1.Value)
+            Assert.Equal("Export abgeschlossen", Exportstand)
             Assert.Equal({"H-E02-P3401"}, d.Codes)
             Dim Lua = Pfad_EEP_Lua.Replace("\", "/") & Anlage
             For Each Skript In {Lua & "_PlanExVorspann.Lua", Lua & "_PlanExMain.Lua", Lua & "_PlanExFunktionen.Lua",
@@ -26,6 +26,33 @@ Public Class ExportTests
             Dim Neu = File.ReadAllText(AnlagenOrdner() & Anlage & "_Neu.anl3")
             Assert.Contains("LuaFn=""PlxZugAnmeld(&quot;001&quot;)""", Neu)
             Assert.Contains("LuaFn=""PlxZielFreig(", Neu)
+            f2.Close()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Zweiter_Export_im_Lauf_ueber_das_Menue_traegt_nur_eigene_Kontakte_mit_Routen_Nummer_ein()
+        Using d As New Dialoge
+            Dim f2 = Hauptfenster(d)
+            Importieren(d, f2, "PEX_Kreuzung")
+            ZeileAnlegen(f2, "3", "4")                          ' over the crossing
+            f2.Button8.PerformClick()
+            f2.Button5.PerformClick()
+            f2.Close()
+            f2 = Hauptfenster(d)
+            Importieren(d, f2, "PEX_Strecke")
+            ZeileAnlegen(f2, "1", "2", Auswahl:=f2.Button1, Eintrag:="Personenverkehr")
+            f2.Button8.PerformClick()
+            Dim Main = Pfad_EEP_Lua.Replace("\", "/") & "PEX_Strecke_PlanExMain.Lua"
+            File.Delete(Main)
+            f2.ExportUndAutomatikToolStripMenuItem.PerformClick()
+            Assert.Equal("Export abgeschlossen", Exportstand)
+            Assert.True(File.Exists(Main))
+            Dim Pex = File.ReadAllLines(PexOrdner() & "PEX_Strecke.pex", Text.Encoding.Default).Count(Function(z) z.StartsWith("Kontakt="))
+            Dim Neu = File.ReadAllText(AnlagenOrdner() & "PEX_Strecke_Neu.anl3")
+            Assert.Equal(Pex, Text.RegularExpressions.Regex.Matches(Neu, "LuaFn=""Plx").Count)
+            Assert.DoesNotContain("PlxKreuFreig", Neu)                  ' the first layout's crossing
+            Assert.Matches("Route=""1""[^>]*LuaFn=""PlxZugAnmeld", Neu)
             f2.Close()
         End Using
     End Sub

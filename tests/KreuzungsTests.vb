@@ -76,12 +76,12 @@ Public Class KreuzungsTests
     Public Sub Individuelle_Kreuzung_prueft_die_Gleis_Ids()
         Using e As New Einstellungen("KzKrzErm=I"), d As New Dialoge
             Kreuz_Ind = 0
-            Dim Schritt = 0
+            Dim Schritt = 0, Laeuft = False          ' a step whose message is answered is not yet over
             d.Weiter = Sub(dlg)
                            Dim f16 = TryCast(dlg, Form16)
                            If TypeOf dlg Is Form17 Then
                                Dialoge.Klicken(CType(dlg, Form17).Button2)
-                           ElseIf f16 IsNot Nothing Then
+                           ElseIf f16 IsNot Nothing AndAlso Not Laeuft Then
                                Dim Schritte As Action() = {
                                    Sub() Eingeben(f16.TextBox1, ""),           ' first pass unlocks only
                                    Sub() Eingeben(f16.TextBox1, "", f16.ListView1),     ' to the list, not into Gleis-Id 2
@@ -102,9 +102,18 @@ Public Class KreuzungsTests
                                        f16.Button1.PerformClick()          ' the same crossing again
                                    End Sub,
                                    Sub() f16.Button3.PerformClick()}
-                               If Schritt < Schritte.Length Then f16.BeginInvoke(Schritte(Schritt))
+                               If Schritt >= Schritte.Length Then Return
+                               Dim s = Schritte(Schritt)
                                Schritt += 1
-                           Else
+                               Laeuft = True
+                               f16.BeginInvoke(Sub()
+                                                   Try
+                                                       s()
+                                                   Finally
+                                                       Laeuft = False
+                                                   End Try
+                                               End Sub)
+                           ElseIf f16 Is Nothing Then
                                Beenden(dlg)
                            End If
                        End Sub
