@@ -133,8 +133,9 @@ Partial Public Class C1
 
         P29_SignalRichtungsPfeil(a, SigX, sg)
 
-        ' Rotate180FlipX is a vertical flip and changes the bitmap in place, so Plx_SigAnz stays
-        ' flipped after this call.
+        ' Rotate180FlipX is a vertical flip. A copy is flipped, as libgdiplus (Mono) flips no bitmap
+        ' a Graphics drew on, so the caller's bitmap stays as it is.
+        Plx_SigAnz = CType(Plx_SigAnz.Clone(), Bitmap)
         Plx_SigAnz.RotateFlip(RotateFlipType.Rotate180FlipX)
         g.DrawImage(Plx_SigAnz, XA, YA, SigX, SigY)
 

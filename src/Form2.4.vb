@@ -401,6 +401,7 @@ Partial Public Class Form2
 500:
         ' Rotate180FlipX is the same as a vertical flip, so geometry Y grows upward on screen.
         ' Anything mapping mouse positions back onto GV coordinates has to undo this flip.
+        Hi = CType(Hi.Clone(), Bitmap)      ' libgdiplus (Mono) flips no bitmap a Graphics drew on, but a copy of it
         Hi.RotateFlip(Drawing.RotateFlipType.Rotate180FlipX)
         ' The box is sized before the image is assigned.
         Call P09_PictureBox1Einstellen(GpX, GpY)

@@ -159,6 +159,7 @@ wr:
         Next
         ' Tracks are drawn with y growing upward and flipped once here. Stored symbol positions
         ' are converted to the flipped image in P44, so they match the picture the user clicks on.
+        ZeichenFlaeche = CType(ZeichenFlaeche.Clone(), Bitmap)  ' libgdiplus (Mono) flips no bitmap a Graphics drew on, but a copy of it
         ZeichenFlaeche.RotateFlip(RotateFlipType.RotateNoneFlipY)
         P09_PictureBox1Einstellen(GpX, GpY)
         PictureBox1.Image = ZeichenFlaeche
@@ -346,6 +347,7 @@ wr:
                 End If
             End If
         Next
+        ZeichenFlaeche = CType(ZeichenFlaeche.Clone(), Bitmap)  ' libgdiplus (Mono) flips no bitmap a Graphics drew on, but a copy of it
         ZeichenFlaeche.RotateFlip(RotateFlipType.RotateNoneFlipY)
         P09_PictureBox1Einstellen(GpX, GpY)
         PictureBox1.Image = ZeichenFlaeche

@@ -70,9 +70,11 @@ Friend Module Bedienung
     ''' <summary>Enters a field, types into it and leaves it for the next control, as Tab does, or
     ''' for the control Nach, as a click there does.</summary>
     Public Sub Eingeben(t As TextBox, s As String, Optional Nach As Control = Nothing)
+        Application.DoEvents()                      ' the focus comes back from a message just closed
         Assert.True(t.Focus(), t.Name)
         t.Text = s
         If Nach Is Nothing Then t.FindForm().SelectNextControl(t, True, True, True, True) Else Nach.Focus()
+        Application.DoEvents()                      ' Mono moves the focus, and checks the field, on its messages
         Assert.False(t.Focused, t.Name)
     End Sub
 
@@ -108,6 +110,16 @@ Friend Module Bedienung
         f2.RadioButton2.Checked = True      ' keine Richtungs-Umkehr
         f2.Button10.PerformClick()          ' Übernehmen
     End Sub
+
+    ''' <summary>How many pixels of the shown layout picture inside a stored click area pass Art.</summary>
+    Public Function Bildpunkte(f2 As Form2, LOX As Single, LOY As Single, RUX As Single, RUY As Single, Art As Func(Of Drawing.Color, Boolean)) As Integer
+        Dim Bild = CType(f2.PictureBox1.Image, Drawing.Bitmap)
+        For x = CInt(LOX) To CInt(RUX) - 1
+            For y = CInt(LOY) To CInt(RUY) - 1
+                If Art(Bild.GetPixel(x, y)) Then Bildpunkte += 1
+            Next
+        Next
+    End Function
 
     ''' <summary>The rows of the timetable list as "start>target:route".</summary>
     Public Function Zeilen(f2 As Form2) As String()

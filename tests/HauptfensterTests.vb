@@ -118,6 +118,27 @@ Public Class HauptfensterTests
     End Sub
 
     <Fact>
+    Public Sub Gezeichnetes_Signal_liegt_in_seiner_Klickflaeche_und_wird_dort_gewaehlt()
+        Using d As New Dialoge
+            Dim f2 = Hauptfenster(d)
+            Importieren(d, f2, "PEX_Strecke")
+            Dim i = Array.IndexOf(StaZi_Signal, "S0001")
+            Dim Flaeche = (StaZi_SymPosRUX(i) - StaZi_SymPosLOX(i) + 1) * (StaZi_SymPosRUY(i) - StaZi_SymPosLOY(i) + 1)
+            Assert.True(Bildpunkte(f2, StaZi_SymPosLOX(i), StaZi_SymPosLOY(i), StaZi_SymPosRUX(i), StaZi_SymPosRUY(i),
+                                   Function(c) c.R > 200 AndAlso c.G > 200 AndAlso c.B < 100) > Flaeche / 2)    ' the yellow label
+            f2.Button2.PerformClick()
+            f2.Button6.PerformClick()
+            f2.Button25.PerformClick()
+            f2.Button11.PerformClick()                  ' Start, then the label
+            Dim x = CInt((StaZi_SymPosLOX(i) + StaZi_SymPosRUX(i)) / 2), y = CInt((StaZi_SymPosLOY(i) + StaZi_SymPosRUY(i)) / 2)
+            Ereignis(f2.PictureBox1, "OnMouseMove", New MouseEventArgs(MouseButtons.None, 0, x, y, 0))
+            Ereignis(f2.PictureBox1, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, x, y, 0))
+            Assert.Equal("0001", f2.TextBox1.Text)
+            f2.Close()
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub Signal_Eingaben_werden_geprueft()
         Using d As New Dialoge
             Dim f2 = Hauptfenster(d)
