@@ -230,6 +230,7 @@ BrauchtKeineAnzeige:
             ' Only targets on a track of type "K" get here. The route list is read back from
             ' Temp_Parm1, Temp_Parm1_Ind and Temp_Parm2 after P62.
             Call P62_TemporaereParameterlisteErstellen(True, DiPla_Weg_I(Zaehler_Z, Zaehler_I), 1)
+            Call P62_TemporaereParameterlisteErstellen(True, DiPla_Weg_K(Zaehler_Z, Zaehler_I), 2)   ' Kontaktpunkte ("P" passiv) je Gleis
 
             ' *** Wenn es sich um ein Durchfahr- bzw. Rangiersignal handelt, bei dem keine Fahrstrasse 
             ' enthalten ist, dann Büro-Fahrstrassen-Automatik bereits hier starten ***************************

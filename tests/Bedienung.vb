@@ -84,9 +84,9 @@ Friend Module Bedienung
     End Sub
 
     ''' <summary>A timetable row from signal Start to signal Ziel (and an alternative target), without
-    ''' reversal, for all trains or for the route or train that Auswahl and Eintrag choose.</summary>
+    ''' reversal unless Umkehr, for all trains or for the route or train that Auswahl and Eintrag choose.</summary>
     Public Sub ZeileAnlegen(f2 As Form2, Start As String, Ziel As String, Optional Alternativ As String = Nothing,
-                            Optional Auswahl As Button = Nothing, Optional Eintrag As String = Nothing)
+                            Optional Auswahl As Button = Nothing, Optional Eintrag As String = Nothing, Optional Umkehr As Boolean = False)
         If Auswahl Is Nothing Then
             f2.Button2.PerformClick()       ' Alle Züge
         Else
@@ -107,7 +107,7 @@ Friend Module Bedienung
             f2.Button20.PerformClick()
         End If
         f2.Button23.PerformClick()          ' weiter zum Ablaufplan
-        f2.RadioButton2.Checked = True      ' keine Richtungs-Umkehr
+        If Umkehr Then f2.RadioButton1.Checked = True Else f2.RadioButton2.Checked = True   ' Richtungs-Umkehr ja / nein
         f2.Button10.PerformClick()          ' Übernehmen
     End Sub
 

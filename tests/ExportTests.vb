@@ -57,6 +57,34 @@ Public Class ExportTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub Umkehr_Zeile_wird_exportiert_und_widerspricht_einer_Zeile_ab_ihrem_Ziel()
+        Using d As New Dialoge
+            Dim Widersprueche As String() = Nothing
+            d.Weiter = Sub(dlg)
+                           If TypeOf dlg Is Form23 Then Widersprueche = CType(dlg, Form23).ListView1.Items.Cast(Of ListViewItem).
+                               Select(Function(i) String.Join(",", i.SubItems.Cast(Of ListViewItem.ListViewSubItem).Select(Function(x) x.Text))).ToArray()
+                           Beenden(dlg)
+                       End Sub
+            d.Antwort("F-E00-P1218") = 5                    ' Zug-Verriegelung: Export nicht abbrechen
+            Dim f2 = Hauptfenster(d)
+            Importieren(d, f2, "PEX_Wende")
+            ZeileAnlegen(f2, "1", "3")                      ' into the reversal track (Signal_unsichtbar)
+            ZeileAnlegen(f2, "4", "9", Umkehr:=True)        ' reversed, to the other station's return signal
+            Assert.Equal({"nein", "ja"}, f2.ListView1.Items.Cast(Of ListViewItem).Select(Function(i) i.SubItems(6).Text))
+            f2.Button8.PerformClick()
+            f2.Button5.PerformClick()
+            Assert.Equal("Export abgeschlossen", Exportstand)
+            Assert.Contains("SetType=""5""", File.ReadAllText(AnlagenOrdner() & "PEX_Wende_Neu.anl3"))   ' the reversal contact
+            ZeileAnlegen(f2, "9", "5")                      ' all trains from the reversed row's target
+            f2.Button8.PerformClick()
+            f2.Button5.PerformClick()
+            Assert.Equal({"2,Alle Züge,3,Alle Züge"}, Widersprueche)
+            Assert.NotEqual("Export abgeschlossen", Exportstand)
+            f2.Close()
+        End Using
+    End Sub
+
     ''' <summary>Lua's own compiler checks the syntax (luac -p).</summary>
     Private Shared Function LuaGueltig(Datei As String) As Boolean
         Dim p = Process.Start(New ProcessStartInfo("luac5.4", "-p """ & Datei & """") With {.UseShellExecute = False})
