@@ -88,19 +88,20 @@ Public Class KreuzungsTests
                                    Sub() Eingeben(f16.TextBox1, ""),           ' first pass unlocks only
                                    Sub() Eingeben(f16.TextBox1, "", f16.ListView1),     ' to the list, not into Gleis-Id 2
                                    Sub() Eingeben(f16.TextBox1, "x", f16.ListView1),
+                                   Sub() Eingeben(f16.TextBox1, "99", f16.ListView1),
                                    Sub() Eingeben(f16.TextBox1, "3", f16.ListView1),
-                                   Sub() Eingeben(f16.TextBox1, "99"),         ' Tab into Gleis-Id 2
                                    Sub()
-                                       Eingeben(f16.TextBox1, "3")
+                                       Eingeben(f16.TextBox1, "5")                 ' Tab into Gleis-Id 2 checks 5
                                        Eingeben(f16.TextBox2, "3")
-                                   End Sub,
-                                   Sub()
-                                       Eingeben(f16.TextBox2, "5")
                                        f16.Button1.PerformClick()
                                    End Sub,
                                    Sub()
                                        Eingeben(f16.TextBox1, "5")
-                                       Eingeben(f16.TextBox2, "3")
+                                       Eingeben(f16.TextBox2, "5")                 ' the same track
+                                   End Sub,
+                                   Sub()
+                                       Eingeben(f16.TextBox1, "3")
+                                       Eingeben(f16.TextBox2, "5")
                                        f16.Button1.PerformClick()          ' the same crossing again
                                    End Sub,
                                    Sub() f16.Button3.PerformClick()}
