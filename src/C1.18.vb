@@ -438,6 +438,7 @@ SigFehler:
             Exit Sub
 
 Anlage10:
+            KzSigKontr = False              ' P77 stellt für diese Anlage fest, ob die Signalkontrolle nötig ist
             P77_SignalDetailsErmitteln("E"c)
             ' The dialog can set KzFehler, and then the remaining steps are skipped.
             If KzSigKontr Then

@@ -64,6 +64,14 @@ Public Class HauptfensterTests
             Assert.Contains("Formsignal_alt", File.ReadAllText(Pfad_PlanEx & "SignalKontrolle.txt"))
             ZeileAnlegen(f2, "3", "4")
             Assert.Equal({"S0003>S0004:12,13,14,15"}, Zeilen(f2))
+            f2.Button8.PerformClick()
+            f2.Close()
+            f2 = PEX100.My.MyProject.Forms.Form2                ' loaded in the same session: the
+            f2.Show()                                           ' signal control is not asked again
+            d.Dateien.Enqueue(PexOrdner() & "PEX_Kreuzung.pex")
+            f2.Button7.PerformClick()
+            Assert.Equal({"S0003>S0004:12,13,14,15"}, Zeilen(f2))
+            Assert.Equal({"H-E02-P3401"}, d.Codes)
             f2.Close()
         End Using
     End Sub
