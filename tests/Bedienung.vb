@@ -121,6 +121,13 @@ Friend Module Bedienung
         Next
     End Function
 
+    ''' <summary>Points at the middle of a stored click area of the layout picture and presses there.</summary>
+    Public Sub FlaecheAnklicken(f2 As Form2, LOX As Single, LOY As Single, RUX As Single, RUY As Single)
+        Dim x = CInt((LOX + RUX) / 2), y = CInt((LOY + RUY) / 2)
+        Ereignis(f2.PictureBox1, "OnMouseMove", New MouseEventArgs(MouseButtons.None, 0, x, y, 0))
+        Ereignis(f2.PictureBox1, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, x, y, 0))
+    End Sub
+
     ''' <summary>The rows of the timetable list as "start>target:route".</summary>
     Public Function Zeilen(f2 As Form2) As String()
         Return f2.ListView1.Items.Cast(Of ListViewItem).

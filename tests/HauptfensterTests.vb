@@ -138,9 +138,7 @@ Public Class HauptfensterTests
             f2.Button6.PerformClick()
             f2.Button25.PerformClick()
             f2.Button11.PerformClick()                  ' Start, then the label
-            Dim x = CInt((StaZi_SymPosLOX(i) + StaZi_SymPosRUX(i)) / 2), y = CInt((StaZi_SymPosLOY(i) + StaZi_SymPosRUY(i)) / 2)
-            Ereignis(f2.PictureBox1, "OnMouseMove", New MouseEventArgs(MouseButtons.None, 0, x, y, 0))
-            Ereignis(f2.PictureBox1, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, x, y, 0))
+            FlaecheAnklicken(f2, StaZi_SymPosLOX(i), StaZi_SymPosLOY(i), StaZi_SymPosRUX(i), StaZi_SymPosRUY(i))
             Assert.Equal("0001", f2.TextBox1.Text)
             f2.Close()
         End Using

@@ -19,9 +19,7 @@ Public Class KreuzungsTests
             f2.KreuzungsAnzeigeEinToolStripMenuItem.PerformClick()
             Assert.True(Bildpunkte(f2, Kreuz_SymPosLOX(0), Kreuz_SymPosLOY(0), Kreuz_SymPosRUX(0), Kreuz_SymPosRUY(0),
                                    Function(c) c.A > 0 AndAlso c.R < 80 AndAlso c.G < 80 AndAlso c.B < 80) > 0)   ' the drawn "O"
-            Dim x = CInt((Kreuz_SymPosLOX(0) + Kreuz_SymPosRUX(0)) / 2), y = CInt((Kreuz_SymPosLOY(0) + Kreuz_SymPosRUY(0)) / 2)
-            Ereignis(f2.PictureBox1, "OnMouseMove", New MouseEventArgs(MouseButtons.None, 0, x, y, 0))
-            Ereignis(f2.PictureBox1, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, x, y, 0))
+            FlaecheAnklicken(f2, Kreuz_SymPosLOX(0), Kreuz_SymPosLOY(0), Kreuz_SymPosRUX(0), Kreuz_SymPosRUY(0))
             Assert.Contains("Gleis-ID 3 / Gleis-ID 14", Gezeigt)
             Assert.Equal(0S, Kreuz_Ind)
             f2.KreuzungsAnzeigeEinToolStripMenuItem.PerformClick()
