@@ -7,7 +7,7 @@ cd "$(dirname "$0")"
 root=$PWD
 work=${PEX100_WORK:-$root/.work}
 case "$1" in
-  test) proj=tests ;;
+  test) proj=tests; work=$root/tests/bin/work ;;
   start) proj=src ;;
   *) echo "usage: $0 test|start" >&2; exit 2 ;;
 esac
@@ -15,13 +15,15 @@ dotnet build "$proj" -nologo -v q
 out=$root/$proj/bin/Debug
 stubs/licence/build.sh "$out"
 stubs/backslash-links.sh "$out"
-# each run starts from the program's shipped data, without files an earlier run wrote
-rm -rf "$out"/Anlagen_100/* "$out"/TempFile/* "$out"/*.txt "$out/Einstellungen"
+if [ "$1" = test ]; then
+  # the tests start from the program's shipped data and a new EEP stand-in, in folders of their own
+  rm -rf "$out"/Anlagen_100/* "$out"/TempFile/* "$out"/*.txt "$out/Einstellungen" "$work"
+  cp -r src/Einstellungen "$out/"
+fi
 mkdir -p "$out"/Anlagen_100/Lua "$out"/Anlagen_100/Krz "$out"/Anlagen_100/Pes "$out"/TempFile
-cp -r src/Einstellungen "$out/"
-rm -rf "$work"
 export MONO_REGISTRY_PATH="$work/registry" HOME="$work/home" LANG=de_DE.UTF-8 MONO_IOMAP=all
-stubs/eep/setup.sh "$work/EEP"
+# the EEP stand-in is laid out once; what the program and the user put there stays
+[ -d "$work/EEP" ] || stubs/eep/setup.sh "$work/EEP"
 cd "$out"
 screen="-screen 0 1024x768x24"
 if [ "$1" = test ]; then
