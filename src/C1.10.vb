@@ -432,6 +432,7 @@ Partial Public Class C1
           If l_SigCodePos > StaZi_DimFuCode Then
             ReDim Preserve StaZi_SigFunCode(StaZi_Dim, l_SigCodePos)
             ReDim Preserve StaZi_SigFunName(StaZi_Dim, l_SigCodePos)
+            StaZi_DimFuCode = l_SigCodePos
           End If
 
           StaZi_SigFunCode(l_StaZiIndex, l_SigCodePos) = CByte(Mid(l_PrxName, 25, 2))
@@ -1068,17 +1069,24 @@ Partial Public Class C1
     l_StreamReader.Close()
 
     '07L-----------------------------------------------------------------
-    Array.Sort(StaVerb_Signale)
+    Dim l_SortFolge(StaVerb_Dim) As Short
+    For i = 0 To StaVerb_Dim
+      l_SortFolge(i) = i
+    Next
+    Array.Sort(StaVerb_Signale, l_SortFolge)
+    Dim l_KzVerwendAlt() As Boolean = StaVerb_KzVerwend.Clone()
+    Dim l_AnzVerwendAlt() As Short = StaVerb_AnzVerwend.Clone()
+    Dim l_DiPZeileAlt() As Short = StaVerb_DiPZeile.Clone()
 
-    ' Array.Sort above reorders only StaVerb_Signale. The slot at StaVerb_Ind is the one added by
-    ' the last growth and is still Nothing. Nothing sorts before every string, so it lands at
-    ' index 0 and the signals fill 1 to StaVerb_Ind. The other three arrays are only shifted up by
-    ' one to match, so they stay paired with their signals only when the StandardVerb lines
-    ' already arrive in sorted order.
+    ' Array.Sort above reorders StaVerb_Signale and records in l_SortFolge the original slot of
+    ' each entry. The slot at StaVerb_Ind is the one added by the last growth and is still
+    ' Nothing. Nothing sorts before every string, so it lands at index 0 and the signals fill 1 to
+    ' StaVerb_Ind. The other three arrays take their values from the recorded original slots, so
+    ' they stay paired with their signals.
     For i = StaVerb_Ind To 1 Step -1
-      StaVerb_KzVerwend(i) = StaVerb_KzVerwend(i - 1)
-      StaVerb_AnzVerwend(i) = StaVerb_AnzVerwend(i - 1)
-      StaVerb_DiPZeile(i) = StaVerb_DiPZeile(i - 1)
+      StaVerb_KzVerwend(i) = l_KzVerwendAlt(l_SortFolge(i))
+      StaVerb_AnzVerwend(i) = l_AnzVerwendAlt(l_SortFolge(i))
+      StaVerb_DiPZeile(i) = l_DiPZeileAlt(l_SortFolge(i))
     Next
     StaVerb_KzVerwend(0) = False
     StaVerb_AnzVerwend(0) = 0
