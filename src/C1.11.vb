@@ -39,7 +39,8 @@ Partial Public Class C1
 		Dim n As Short
 		
 		
-		Dim IndGl1, IndGl2, IndGl3, IndGl4, IndAnlGl1, IndAnlGl2, IndAnlGl3, IndAnlGl4, Winkel As Short
+		Dim IndGl1, IndGl2, IndGl3, IndAnlGl1, IndAnlGl2, IndAnlGl3, IndAnlGl4, Winkel As Short
+		Dim IndGl4 As Integer
 		
 		
 		' Balkenanzeige initialisieren
@@ -131,6 +132,7 @@ Partial Public Class C1
 		' FileMode.Create replaces any existing project file of that name.
 		Datei = New System.IO.FileStream(P1, System.IO.FileMode.Create)
 		DateiWr = New System.IO.StreamWriter(Datei)
+		Try
 		
 		
 		Satz = "PrxName=" & Trim(EEPAnl_PexName)
@@ -688,7 +690,9 @@ Partial Public Class C1
 		Next 
 
         ' Closing the writer flushes the buffered lines and closes the underlying FileStream.
+        Finally
         DateiWr.Close()
+        End Try
 
         ' The change flag is cleared only after the whole file has been written. If an exception
         ' occurs earlier, the layout stays marked as changed.
