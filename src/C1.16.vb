@@ -281,8 +281,9 @@ Partial Public Class C1
                         ' S entries are left out of the switch counters here and are counted in
                         ' the GK3 arrays instead.
                         If EEP_GleisTyp(GleisInd) = "W" Or EEP_GleisTyp(GleisInd) = "X" Or EEP_GleisTyp(GleisInd) = "D" Or EEP_GleisTyp(GleisInd) = "E" Then
-                            ' KzF is not checked. On a miss, P54 returns index 0.
+                            ' On a miss, P54 returns index 0 and sets KzF, and the step is not counted.
                             P54_WeicheIDNrSuchen(SigId, WeichenInd, KzF)
+                            If KzF Then Continue For
                             Weiche_AnzVerw(WeichenInd) += 1
                             If Temp_Weg_K(k) = "A" Then Weiche_AnzAkt(WeichenInd) += 1
                             If Temp_Weg_K(k) = "P" Then Weiche_AnzPas(WeichenInd) += 1
