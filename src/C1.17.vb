@@ -306,14 +306,15 @@ Partial Public Class C1
                             ReDim Preserve Temp_Parm1(Temp_Parm1_Dim)
                         End If
 
-                        ' This moves past the comma, so the comma is never stored and the next
-                        ' character starts the new entry. A trailing comma then appends an empty
-                        ' string, because Mid past the end returns "".
-                        Ind1 += 1S
+                        ' The comma is never stored and the next character starts the new
+                        ' entry. A trailing comma then leaves an empty string as the last entry.
+                        Temp_Parm1(Temp_Parm1_Ind) = ""
+
+                    Else
+
+                        Temp_Parm1(Temp_Parm1_Ind) &= Mid(s, Ind1, 1S)
 
                     End If
-
-                    Temp_Parm1(Temp_Parm1_Ind) &= Mid(s, Ind1, 1S)
 
                 Next Ind1
 
@@ -354,11 +355,13 @@ Partial Public Class C1
                             ReDim Preserve Temp_Parm2(Temp_Parm2_Dim)
                         End If
 
-                        Ind1 += 1S
+                        Temp_Parm2(Temp_Parm2_Ind) = ""
+
+                    Else
+
+                        Temp_Parm2(Temp_Parm2_Ind) &= Mid(s, Ind1, 1S)
 
                     End If
-
-                    Temp_Parm2(Temp_Parm2_Ind) &= Mid(s, Ind1, 1S)
 
                 Next Ind1
 
@@ -381,9 +384,9 @@ Partial Public Class C1
                     Temp_Parm3_Dim = 1S
                 End If
 
-                ' Unlike the other three cases, the loop length here comes from the trimmed
-                ' string, while Mid still reads the untrimmed one.
-                Len_s = CShort(Len(Trim(s)))
+                ' Unlike the other three cases, the loop length here leaves out trailing
+                ' spaces, while Mid reads the string from its first character.
+                Len_s = CShort(Len(RTrim(s)))
 
                 For Ind1 = 1S To Len_s
 
@@ -396,11 +399,13 @@ Partial Public Class C1
                             ReDim Preserve Temp_Parm3(Temp_Parm3_Dim)
                         End If
 
-                        Ind1 += 1S
+                        Temp_Parm3(Temp_Parm3_Ind) = ""
+
+                    Else
+
+                        Temp_Parm3(Temp_Parm3_Ind) &= Mid(s, Ind1, 1S)
 
                     End If
-
-                    Temp_Parm3(Temp_Parm3_Ind) &= Mid(s, Ind1, 1S)
 
                 Next Ind1
 
@@ -436,11 +441,13 @@ Partial Public Class C1
                             ReDim Preserve Temp_Parm4(Temp_Parm4_Dim)
                         End If
 
-                        Ind1 += 1S
+                        Temp_Parm4(Temp_Parm4_Ind) = ""
+
+                    Else
+
+                        Temp_Parm4(Temp_Parm4_Ind) &= Mid(s, Ind1, 1S)
 
                     End If
-
-                    Temp_Parm4(Temp_Parm4_Ind) &= Mid(s, Ind1, 1S)
 
                 Next Ind1
 
@@ -544,7 +551,7 @@ Partial Public Class C1
 
             ' The start signal counts one use per plan, however many targets follow. It does not
             ' set relevance by itself.
-            PaZiel_AnzVerw(x) += 1S
+            If Not KzF Then PaZiel_AnzVerw(x) += 1S
 
             For ZielInd As Byte = 0 To 2
 
@@ -566,9 +573,9 @@ Partial Public Class C1
                             ' Only path entries marked "P" on a "G" track with a signal key count
                             ' here. Every passive target found this way becomes relevant, even if
                             ' it is used only once.
-                            PaZiel_AnzVerw(y) += 1S
+                            If Not KzF Then PaZiel_AnzVerw(y) += 1S
 
-                            If PaZiel_AnzVerw(y) > 0S Then
+                            If Not KzF AndAlso PaZiel_AnzVerw(y) > 0S Then
                                 PaZiel_KzRelevant(y) = True
                             End If
 
