@@ -52,7 +52,7 @@ Partial Public Class C1
                     Plz = Plz + 1
                 Loop While Plz < 3
                 DpB = DpB + 1
-            Loop While DpB < DiPla_Index - 1
+            Loop While DpB < DiPla_Index
             DpA = DpA + 1
         Loop While DpA < DiPla_Index - 1
 
@@ -490,7 +490,7 @@ Anlage10:
                                 StaZi_SigFunName(SigAnlId, FuCd + 2) = SigKon_SigFunFaName(FuCd, SigKonId)
                             End If
                         Next FuCd
-                        For FuCd = 11 To StaZi_DimFuCode
+                        For FuCd = 13 To StaZi_DimFuCode
                             StaZi_SigFunCode(SigAnlId, FuCd) = Nothing
                             StaZi_SigFunName(SigAnlId, FuCd) = Nothing
                         Next FuCd
@@ -562,7 +562,7 @@ Anlage10:
             Select Case EEP_WinkelAnfang(GlSuch)
                 ' Examples: 180 gives WO, 90 gives NS, 0 gives WO, 300 gives NS. The comparisons
                 ' are strict, so 135 gives NS and -45 gives NS.
-                Case Is > 215
+                Case Is > 225
                     RiAnf = "NS"
                 Case Is > 135
                     RiAnf = "WO"
