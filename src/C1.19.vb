@@ -86,7 +86,7 @@ Partial Public Class C1
             ' CByte raises an error when those two characters are not numeric.
             h = CByte(SigFun)
             If h > StaZi_DimFuCode Then
-              StaZi_DimFuCode = StaZi_DimFuCode + 1
+              StaZi_DimFuCode = h
 
               ' ReDim Preserve may only change the last dimension, so the first bound must stay
               ' StaZi_Dim.
@@ -475,8 +475,8 @@ Partial Public Class C1
 
   Public Shared Sub P85_EEPDatenVomClipBoard()
 
-    Dim i As Byte
-    Dim j As Byte
+    Dim i As Integer
+    Dim j As Integer
 
     Dim PosS As String = ""
 
