@@ -169,7 +169,7 @@ Partial Public Class C1
         Abstand = p - Winkel
         GoTo 30
 20:
-        ' Example: 240 becomes 60. Angles from 45 to 225 keep their value, so 100 uses Sin(100°).
+        ' Example: 240 becomes 60. Angles from 45 to 225 keep their value, so 100 uses Cos(100°).
         If EEP_WinkelAnfang(StartGleis) > 225 Then
             WinkelAD180 = EEP_WinkelAnfang(StartGleis) - 180
         Else
@@ -185,7 +185,7 @@ Partial Public Class C1
         Else
             b = WinkelAD180 * Math.PI / 180
             c = a
-            Winkel = WegLaenge * Math.Sin(b) / Math.Sin(c)
+            Winkel = WegLaenge * Math.Abs(Math.Cos(b)) / Math.Sin(c)
         End If
 
         p = EEP_Pos_X(ZielGleis) - EEP_Pos_X(StartGleis)
