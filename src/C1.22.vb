@@ -29,10 +29,9 @@ Partial Public Class C1
         Next
 
         If f <> "" Then
-            ' Convert.ToSingle reads with the current culture, so the comma is taken as the
-            ' decimal separator there.
-            F1 = Convert.ToSingle(f)
-            If F1 < GLow Or F1 > GHigh Then
+            ' Single.TryParse reads with the current culture, so the comma is taken as the
+            ' decimal separator there. Text that cannot be read sets the error flag.
+            If Not Single.TryParse(f, F1) OrElse F1 < GLow Or F1 > GHigh Then
                 KzFehl = True
             Else
             End If
@@ -62,7 +61,7 @@ Partial Public Class C1
         Parameter = RTrim(sp)
 
         '*** Parameter-Inhalt abtrennen ***
-        For p = q1 To Len(Parmsatz) - 1
+        For p = q1 To Len(Parmsatz)
             If Mid(Parmsatz, p, 1) = "=" Then
                 sp = " "             ' Initialisierung
                 sp = sp.PadRight(Len(Parmsatz), " "c)
@@ -288,9 +287,9 @@ Partial Public Class C1
             ' The match is on the name prefix and is case-sensitive. Every matching process is
             ' raised, so the last one found ends up in front.
             If p.ProcessName.StartsWith(ProcessName) Then
-                ' FindWindow searches by title alone, so it returns the first top-level window
-                ' with that title, whichever process owns it.
-                Dim hWnd = Win32Api.FindWindow(Nothing, p.MainWindowTitle)
+                ' The main window handle of this process is used; a process without one is
+                ' skipped.
+                Dim hWnd = p.MainWindowHandle
                 If Not hWnd.Equals(IntPtr.Zero) Then
                     Debug.WriteLine(hWnd.ToString)
                     Win32Api.SetForegroundWindow(hWnd)
