@@ -86,17 +86,20 @@ Partial Public Class C1
             ' converts to 0 and becomes "000000", which fails the version check below.
             EEPVersion = RegKey_EEPder_Kunde.GetValue("VERSION")                                                                        '   Versuchsweise immer umsetzen !
             EEP_Vers_String = EEPVersion.ToString("000000")
+            RegKey_EEPder_Kunde.Close()
 
         Catch ex As Exception
 
             Try
-                ' This fallback sets only the .Unp and LUA paths; Pfad_EEP keeps the value it had
-                ' before this call.
+                ' This fallback sets the same paths as the main branch.
                 RegKey_EEPder_Kunde = Registry.LocalMachine.OpenSubKey("Software\Wow6432Node\Trend\EEP " & EEP_Aktuell_String & ".00\EEXP", False)  '   EEP-Eintrag
+                Pfad_EEP = RegKey_EEPder_Kunde.GetValue("Directory") & "\" & "Resourcen\"                                                       '   Pfad der EEP-Installation
                 Pfad_EEP_Unp = RegKey_EEPder_Kunde.GetValue("Directory") & "\Resourcen.Unp\"                                                    '   Pfad der EEP-Installation
                 Pfad_EEP_Lua = RegKey_EEPder_Kunde.GetValue("Directory") & "\LUA\"                                                              '   Pfad der EEP-Installation
                 EEPVersion = RegKey_EEPder_Kunde.GetValue("VERSION")                                                                            '   Nur feststellen, ob EEP-Eintrag vorhanden ?
                 EEP_Vers_String = EEPVersion.ToString("000000")                                                                                 '   installierte EEP-Version ALS String 
+
+                RegKey_EEPder_Kunde.Close()
 
             Catch ex2 As Exception
                 '   EEP nicht vorhanden
@@ -115,6 +118,7 @@ Partial Public Class C1
             If Not KzEEPAnlOrdner = True Then
                 Pfad_EEP_Anlagen_Akt = RegKey_EEPder_Kunde.GetValue("ANLPath") & "\"                                                '   Pfad Anlagen-Verzeichnis EEP
             End If
+            RegKey_EEPder_Kunde.Close()
 
         Catch ex As Exception
             Try
@@ -126,15 +130,16 @@ Partial Public Class C1
                     Pfad_EEP_Anlagen_Akt = RegKey_EEPder_Kunde.GetValue("ANLPath") & "\"                                                '   Pfad Anlagen-Verzeichnis EEP
                 End If
 
+                RegKey_EEPder_Kunde.Close()
+
             Catch ex2 As Exception
                 '   EEP-Eintrag fehlt !
             End Try
         End Try
 
-        ' This compares text, not numbers. It orders correctly only because the version is padded
-        ' to six digits, so "065536" sorts below "720896". If neither registry read succeeded, the
-        ' string is still Nothing, which VB compares as "", so this takes the error branch.
-        If EEP_Vers_String >= "720896" Then                                                                                         '   älteste Version mit Programmierung
+        ' This compares numbers, so versions of any digit count order correctly. If neither
+        ' registry read succeeded, EEPVersion is still 0, so this takes the error branch.
+        If EEPVersion >= 720896 Then                                                                                                '   älteste Version mit Programmierung
             P94_ParameterSpeichern()
 
         Else
@@ -187,6 +192,7 @@ Partial Public Class C1
                         End If
                     Next WortPos
                 End If
+                If RegKey_Win IsNot Nothing Then RegKey_Win.Close()
 
             Catch ex As Exception
                 '   -----------------------------------------
@@ -248,6 +254,7 @@ Partial Public Class C1
         Dim MeinReader As StreamReader                          '   File_Open = Nicht verwalteter Code: Notausstieg ?
         ' A missing parameter file throws here, and the exception is not caught in this method.
         MeinReader = System.IO.File.OpenText(File_Parameter)
+        Try
         '   -------------------------------------------------------
         '   Schleife Steuer-Satz ===> Registry
         '   -------------------------------------------------------
@@ -447,7 +454,9 @@ Partial Public Class C1
             '   nächster Satz der Parameter-Datei            
             '   --------------------------------------------------- 
         Loop
-        MeinReader.Close()
+        Finally
+            MeinReader.Close()
+        End Try
 
         '   --------------------------------------------------- 
         '   und zum Update des Registry-Eintrages            
