@@ -29,14 +29,14 @@ Partial Public Class C1
                 If KzErr = True Then Exit Sub
                 e = Y
             Else
-                e = Laenge
+                e = If(NormWinkel = 0, Laenge, 0)
             End If
             If (NormWinkel <> 0) And (NormWinkel <> 90) Then
                 Dreieck("c", "a", NormWinkel, 0, 90, 0, 0, Laenge, Y, KzErr)
                 If KzErr = True Then Exit Sub
                 a = Y
             Else
-                a = Laenge
+                a = If(NormWinkel = 90, Laenge, 0)
             End If
 
             ' The straight case reads the incoming Lage, not LageNeu. A letter other than O/W or
@@ -410,7 +410,7 @@ GleisEndeAdr_W378:
                 If e = 0 Then
                     AdrNeu_X = AdrAlt_X - d
                     AdrNeu_Y = AdrAlt_Y
-                    WinkelNeu = Winkel + Kruemm - 360
+                    WinkelNeu = Winkel + Kruemm
                     P08_WinkelKzErmitteln(WinkelNeu, LageNeu)
                     Exit Sub
                 End If
@@ -554,7 +554,7 @@ GleisEndeAdr_W500:
                                     ' ends here. The other branches leave NormWinkel unchanged.
                                     If Winkel < 0 Or Winkel > 269.9999999 Then
                                         Lage = "OS"
-                                        NormWinkel = Winkel * -1
+                                        NormWinkel = If(Winkel < 0, Winkel * -1, 360 - Winkel)
                                     End If
                                 End If
                             End If
