@@ -239,8 +239,8 @@ Nchst_XQ:
     Public Shared Sub P18A_VerschaerfterKreuzungsAusschluss(ByVal xq As Integer, ByVal AnfId As Integer, ByVal EndId As Integer,
                                                      ByRef KzW As Boolean)
         ' FStr-Gleis mit definiertem Ende Anfang : Prüfen ob Ende zu einer Weiche führt, dann gilt kein vershärfter Kreuzungsausshcluß mehr, also zurück
-        Dim vInd As Integer
-        Dim wInd As Integer
+        Dim vInd As Integer = -1
+        Dim wInd As Integer = -1
 
         KzW = False
 
@@ -250,11 +250,11 @@ Nchst_XQ:
         '-----------------------------------------Feststellen ob sich an Anfag eine Weiche befindet
 
         P18B_BrueckeGleisIDGleisInd(AnfId, vInd)
-        If EEP_GleisTyp(vInd) = "W" Or EEP_GleisTyp(vInd) = "D" Or EEP_GleisTyp(vInd) = "X" Or EEP_GleisTyp(vInd) = "S" Then
+        If vInd >= 0 AndAlso (EEP_GleisTyp(vInd) = "W" Or EEP_GleisTyp(vInd) = "D" Or EEP_GleisTyp(vInd) = "X" Or EEP_GleisTyp(vInd) = "S") Then
             KzW = True
         Else
             P18B_BrueckeGleisIDGleisInd(EndId, wInd)
-            If EEP_GleisTyp(wInd) = "W" Or EEP_GleisTyp(wInd) = "D" Or EEP_GleisTyp(wInd) = "X" Or EEP_GleisTyp(wInd) = "S" Then
+            If wInd >= 0 AndAlso (EEP_GleisTyp(wInd) = "W" Or EEP_GleisTyp(wInd) = "D" Or EEP_GleisTyp(wInd) = "X" Or EEP_GleisTyp(wInd) = "S") Then
                 KzW = True
             Else
                 Exit Sub '---------------------Wenn WEICHE: Dann verschärfteter KrzAusschluß = p2B nicht ok
