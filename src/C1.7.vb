@@ -230,6 +230,8 @@ LabSchritt1:
 
             ' Die Hauptrichtung ergibt sich aus dem Winkel zwischen 0 und 360 Grad
             Select Case WinkelAngepasst
+                Case Is > 315
+                    HVW = "WO"
                 Case Is > 225
                     HVW = "NS"
                 Case Is > 135
@@ -342,7 +344,7 @@ LabZielErreicht:
             End If
 
             If RichOW = Mid(EEP_SignalRicht(SchrittInd), 1, 1) Then
-                If WinkelSig > 90 Or WinkelSig < 270 Then GoTo LabZielEinfuegen
+                If WinkelSig < 90 Or WinkelSig > 270 Then GoTo LabZielEinfuegen
                 GoTo LabFehlend
             End If
 
@@ -955,6 +957,7 @@ LabWeicheE:
 
             If Zi = "GA" Then
                 Wahl = "A"
+            Else
                 Wahl = "N"
                 P22_WeichenstrasseStepEinfuegen(Funkt, SchrittInd, "N", False, False, False, False, False, False, False, "N", Zi, RC, FehlNr)
                 If RC = 4 Then GoTo LabWeicheInd
@@ -1145,10 +1148,9 @@ LabSW2A:
             GoTo LabSchritt1
         End If
 
-        ' This uses FolgeGleisInd rather than SchrittInd. When the handler is reached by
-        ' backtracking, FolgeGleisInd was set to SchrittInd at its top, so both name the
-        ' stored crossing step.
-        P22_WeichenstrasseStepEinfuegen(Funkt, FolgeGleisInd, "A", KzWegGeradeA, KzWegA, KzWegBogenA, KzTW, TWKantex, TWWinkelx, KzKurz, WSimLaufX, Zi, RC, FehlNr)
+        ' This uses SchrittInd, which names the crossing step whether the handler is reached
+        ' by backtracking or freshly from any successor of the previous track.
+        P22_WeichenstrasseStepEinfuegen(Funkt, SchrittInd, "A", KzWegGeradeA, KzWegA, KzWegBogenA, KzTW, TWKantex, TWWinkelx, KzKurz, WSimLaufX, Zi, RC, FehlNr)
         If RC = 4 Then GoTo LabWeicheInd
         If RC = 9 Or KzFehler = True Then Exit Sub
 
@@ -1209,8 +1211,10 @@ LabWeicheRW:
                 ' the message with K1 as insert.
                 Case "WHS"
                     FehlNr = "E-E00-P2002"
+                    RC = 9
                     Exit Sub
                 Case "GBS"
+                    RC = 9
                 Case "F21"
                     RC = 9
                     Exit Sub
@@ -1230,8 +1234,10 @@ LabWeicheRW:
         Select Case Funkt
             Case "WHS"
                 FehlNr = "E-E00-P2003"
+                RC = 9
                 Exit Sub
             Case "GBS"
+                RC = 9
             Case "F21"
                 RC = 9
                 Exit Sub
@@ -1252,8 +1258,10 @@ LabFehlend:
         Select Case Funkt
             Case "WHS"
                 FehlNr = "E-E00-P2004"
+                RC = 9
                 Exit Sub
             Case "GBS"
+                RC = 9
             Case "F21"
                 RC = 9
                 Exit Sub
