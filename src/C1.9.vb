@@ -127,7 +127,9 @@ Partial Public Class C1
         ' XA, YA.
         KZ = New Rectangle(0, 0, SigX, SigY)
 
-        sg.FillRectangle(New SolidBrush(Color.Yellow), KZ)
+        Using GelbBrush As New SolidBrush(Color.Yellow)
+            sg.FillRectangle(GelbBrush, KZ)
+        End Using
         sg.DrawString(CKZ, KzFond, KzBrush, KZ)
         sg.TextRenderingHint = Drawing.Text.TextRenderingHint.SingleBitPerPixelGridFit
 
@@ -174,7 +176,7 @@ Partial Public Class C1
         Dim Dif As Single = EEP_WinkelEnde(a) - EEP_WinkelAnfang(a)
 
         If Dif < 0 Then
-            If Dif < 90 Then
+            If Dif < -90 Then
                 sWi2 = EEP_WinkelAnfang(a)
             Else
                 sWi2 = EEP_WinkelEnde(a)
@@ -205,7 +207,7 @@ Partial Public Class C1
                     ElseIf sWi2 >= 247.5 Then : SigPf = SigPfeil33_270 : PfL = 11
                     ElseIf sWi2 >= 202.5 Then : SigPf = SigPfeil33_225 : PfL = 9
                     ElseIf sWi2 >= 157.5 Then : SigPf = SigPfeil33_180 : PfL = 6
-                    ElseIf sWi2 >= 115.5 Then : SigPf = SigPfeil33_135 : PfL = 9
+                    ElseIf sWi2 >= 112.5 Then : SigPf = SigPfeil33_135 : PfL = 9
                     ElseIf sWi2 >= 67.5 Then : SigPf = SigPfeil33_090 : PfL = 11
                     ElseIf sWi2 >= 22.5 Then : SigPf = SigPfeil33_045 : PfL = 9
                     Else : SigPf = SigPfeil33_000 : PfL = 6
@@ -217,7 +219,7 @@ Partial Public Class C1
                     ElseIf sWi2 >= 247.5 Then : SigPf = SigPfeil36_270 : PfL = 11
                     ElseIf sWi2 >= 202.5 Then : SigPf = SigPfeil36_225 : PfL = 9
                     ElseIf sWi2 >= 157.5 Then : SigPf = SigPfeil36_180 : PfL = 6
-                    ElseIf sWi2 >= 115.5 Then : SigPf = SigPfeil36_135 : PfL = 9
+                    ElseIf sWi2 >= 112.5 Then : SigPf = SigPfeil36_135 : PfL = 9
                     ElseIf sWi2 >= 67.5 Then : SigPf = SigPfeil36_090 : PfL = 11
                     ElseIf sWi2 >= 22.5 Then : SigPf = SigPfeil36_045 : PfL = 9
                     Else : SigPf = SigPfeil36_000 : PfL = 6
@@ -228,7 +230,7 @@ Partial Public Class C1
                     ElseIf sWi2 >= 247.5 Then : SigPf = SigPfeil42_270 : PfL = 11
                     ElseIf sWi2 >= 202.5 Then : SigPf = SigPfeil42_225 : PfL = 9
                     ElseIf sWi2 >= 157.5 Then : SigPf = SigPfeil42_180 : PfL = 6
-                    ElseIf sWi2 >= 115.5 Then : SigPf = SigPfeil42_135 : PfL = 9
+                    ElseIf sWi2 >= 112.5 Then : SigPf = SigPfeil42_135 : PfL = 9
                     ElseIf sWi2 >= 67.5 Then : SigPf = SigPfeil42_090 : PfL = 11
                     ElseIf sWi2 >= 22.5 Then : SigPf = SigPfeil42_045 : PfL = 9
                     Else : SigPf = SigPfeil42_000 : PfL = 6
@@ -244,7 +246,7 @@ Partial Public Class C1
                     ElseIf sWi2 >= 247.5 Then : SigPf = SigPfeil33_090 : PfL = 11
                     ElseIf sWi2 >= 202.5 Then : SigPf = SigPfeil33_045 : PfL = 9
                     ElseIf sWi2 >= 157.5 Then : SigPf = SigPfeil33_000 : PfL = 6
-                    ElseIf sWi2 >= 115.5 Then : SigPf = SigPfeil33_315 : PfL = 9
+                    ElseIf sWi2 >= 112.5 Then : SigPf = SigPfeil33_315 : PfL = 9
                     ElseIf sWi2 >= 67.5 Then : SigPf = SigPfeil33_270 : PfL = 11
                     ElseIf sWi2 >= 22.5 Then : SigPf = SigPfeil33_225 : PfL = 9
                     Else : SigPf = SigPfeil33_180 : PfL = 6
@@ -256,7 +258,7 @@ Partial Public Class C1
                     ElseIf sWi2 >= 247.5 Then : SigPf = SigPfeil36_090 : PfL = 11
                     ElseIf sWi2 >= 202.5 Then : SigPf = SigPfeil36_045 : PfL = 9
                     ElseIf sWi2 >= 157.5 Then : SigPf = SigPfeil36_000 : PfL = 6
-                    ElseIf sWi2 >= 115.5 Then : SigPf = SigPfeil36_315 : PfL = 9
+                    ElseIf sWi2 >= 112.5 Then : SigPf = SigPfeil36_315 : PfL = 9
                     ElseIf sWi2 >= 67.5 Then : SigPf = SigPfeil36_270 : PfL = 11
                     ElseIf sWi2 >= 22.5 Then : SigPf = SigPfeil36_225 : PfL = 9
                     Else : SigPf = SigPfeil36_180 : PfL = 6
@@ -267,7 +269,7 @@ Partial Public Class C1
                     ElseIf sWi2 >= 247.5 Then : SigPf = SigPfeil42_090 : PfL = 11
                     ElseIf sWi2 >= 202.5 Then : SigPf = SigPfeil42_045 : PfL = 9
                     ElseIf sWi2 >= 157.5 Then : SigPf = SigPfeil42_000 : PfL = 6
-                    ElseIf sWi2 >= 115.5 Then : SigPf = SigPfeil42_315 : PfL = 9
+                    ElseIf sWi2 >= 112.5 Then : SigPf = SigPfeil42_315 : PfL = 9
                     ElseIf sWi2 >= 67.5 Then : SigPf = SigPfeil42_270 : PfL = 11
                     ElseIf sWi2 >= 22.5 Then : SigPf = SigPfeil42_225 : PfL = 9
                     Else : SigPf = SigPfeil42_180 : PfL = 6
