@@ -450,7 +450,7 @@ Public Class C3
         ReDim KopXml_NodeType(KopXml_Dim), KopXml_Name(KopXml_Dim), KopXml_Value(KopXml_Dim), KopXml_KzLeer(KopXml_Dim)
 
         x = 0
-        While x <= Xml_Index
+        While x < Xml_Index
             ' Each GleisID row starts a new set of ranges; ranges found before it are discarded.
             If Xml_Name(x) = "GleisID" Then
                 GleisId_int = CInt(Xml_Value(x))
@@ -519,6 +519,7 @@ Public Class C3
                                 Exit For
                             End If
                         Next
+                        Tabelle_Ein = i + 1 'SetType-Zeile
                     Case "1"c, "3"c, "5"c, "7"c
                         P14_FahrzeugKontaktRelevanzPruefen(GleisId_int, KzNullSig)
                 End Select
@@ -701,7 +702,7 @@ Public Class C3
 
     End Sub
 
-    Public Shared Sub P18_PrüfungGleisIdinEinemWeg(ByVal KontaktZiel As Integer, ByVal KzImWeg As Boolean)
+    Public Shared Sub P18_PrüfungGleisIdinEinemWeg(ByVal KontaktZiel As Integer, ByRef KzImWeg As Boolean)
         Dim GleisID As String = Nothing
         Dim KeyInd As Integer = 0
         Dim x As Integer
@@ -1071,13 +1072,9 @@ Gefunden:
                 Case System.Xml.XmlNodeType.EndElement
                     Writer.WriteEndElement()
                 Case System.Xml.XmlNodeType.Element
-                    ' For Local the empty flag is forced off, so no end tag is written for it here
-                    ' even if the source element is empty.
-                    If Reader.Name = "Local" Then           'Bereich lokale Sound-Bezeichnungen 
-                        RLeer = False
-                    Else
-                        RLeer = Reader.IsEmptyElement
-                    End If
+                    ' Every element, Local (the local sound names) included, takes its empty flag
+                    ' from the source, so an empty element is closed here.
+                    RLeer = Reader.IsEmptyElement
 
                     Writer.WriteStartElement(Reader.Name)
                     While Reader.MoveToNextAttribute() = True
@@ -1161,7 +1158,7 @@ Gefunden:
 
     ''' <summary>
     ''' Once the [EEPLuaData] header has appeared on this or an earlier line, every line containing
-    ''' "DS_" plus the start slot has the value after its next = " reset. With slot 3, DS_3 = "1"
+    ''' "DS_" plus the start slot and no further digit has the value after its next = " reset. With slot 3, DS_3 = "1"
     ''' becomes DS_3 = "0". Lines without a match come back unchanged.
     ''' </summary>
     Public Shared Sub P33_StatusSuchenUndAustauschen(ByVal LuaSatzAlt As String, ByRef LuaSatzNeu As String, ByRef KzLuaDate As Boolean)
@@ -1196,7 +1193,7 @@ Suche1:
         End If
 
 Nexte:
-        If Mid(LuaSatzNeu, e, LaenO) = NTE Then
+        If Mid(LuaSatzNeu, e, LaenO) = NTE And Not (Mid(LuaSatzNeu, e + LaenO, 1) Like "#") Then
             e = e + LaenO
         Else
             e = e + 1
@@ -1299,7 +1296,7 @@ Suche4:
         ' Values "000", "XXX" and "xxx" leave KontaktDist unchanged. "050" is written as 50 by the
         ' ##0 format.
         If SonstPara1_First <> "000" And SonstPara1_First <> "XXX" And SonstPara1_First <> "xxx" Then
-            SPFZiel = SonstPara1_First
+            If SonstPara1_First <> "" Then SPFZiel = SonstPara1_First
             KonParmValue(27) = (SPFZiel).ToString("##0")
         End If
 
@@ -1490,7 +1487,7 @@ Suche4:
         UmkParmValue(13) = LiParm
         UmkParmValue(8) = "5"  'SetType immer 5
         UmkParmValue(9) = "0"
-        UmkParmValue(11) = Kontakt_Verzoeg(x)
+        UmkParmValue(10) = Kontakt_Verzoeg(x)
         UmkParmValue(23) = ""
         UmkParmValue(25) = 0
 

@@ -26,6 +26,7 @@ Public Class ExportTests
             Dim Neu = File.ReadAllText(AnlagenOrdner() & Anlage & "_Neu.anl3")
             Assert.Contains("LuaFn=""PlxZugAnmeld(&quot;001&quot;)""", Neu)
             Assert.Contains("LuaFn=""PlxZielFreig(", Neu)
+            Assert.DoesNotContain("</Local>", Neu)      ' an empty element stays empty
             f2.Close()
         End Using
     End Sub
