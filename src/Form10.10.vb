@@ -262,6 +262,7 @@ Partial Public Class Form10
             Dim FimoKreuzGlIdR As Short = Kreuz_GleisId2(i3)
             EEPKreuzIndR = Kreuz_GleisInd2(i3)
             Dim KreuzKzR As Boolean = Kreuz_KzRelevant(i3)
+            If KreuzKzR = False Then Continue For
             Dim kfL1 As Single = EEP_Laenge(EEPKreuzInd)
             Dim kfL2 As Single = EEP_Laenge(EEPKreuzIndR)
             kfR1 = EEP_LageAnfang(EEPKreuzInd)
@@ -344,8 +345,8 @@ Partial Public Class Form10
                         TestPos = ViaLaenge * 100 - VorSigPos
                         ProzVorSigPos = TestPos
                         ' Under 50 a warning is raised and the contact sits on the signal itself.
-                        ' Under 210 the contact keeps 50 clear of the end, so 150 gives an offset
-                        ' of 100. From 210 on, the offset is fixed at 200.
+                        ' Under 250 the contact keeps 50 clear of the end, so 150 gives an offset
+                        ' of 100. From 250 on, the offset is fixed at 200.
                         If ProzVorSigPos < 50 Then
                             ' Resets the error fields first, so the values set below are not mixed
                             ' with leftovers from an earlier message.
@@ -356,7 +357,7 @@ Partial Public Class Form10
                             Fehl_Detail = False
                             P99_FehlerBehandlung()
                             AbstandViaSig = 0
-                        ElseIf ProzVorSigPos < 210 Then
+                        ElseIf ProzVorSigPos < 250 Then
                             AbstandViaSig = TestPos - 50
                         Else
                             AbstandViaSig = 200
