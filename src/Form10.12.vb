@@ -548,6 +548,7 @@ NächsteStufe:
 NächsterEintrag:
                 I = I + 1
                 If I < C1.Temp_Parm1_Ind Then GoTo NächsteStufe
+                GoTo NächsterDiPlan
 
 VordiplanEintragen:
                 ' Vordiplan kommt Dip zuvor:
