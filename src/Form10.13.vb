@@ -374,21 +374,24 @@ Partial Public Class Form10
             Exit Sub
         End If
         Dim QP_eva As System.IO.StreamReader = System.IO.File.OpenText(lua_datei)
+        Try
         '
         Do While QP_eva.Peek() > -1
             Lua_Zeile = QP_eva.ReadLine()
             For y = 1 To Len(Trim(Lua_Zeile))                           'Suche nach LUA-Datensätze vom gewünschten Typ
                 If (Mid$(Lua_Zeile, y, 3) = "DN_" Or Mid$(Lua_Zeile, y, 3) = "DS") Then
-                    ' P92 always parses from column 4 of the line, never from position y. Every
-                    ' hit within one line therefore yields the same sn.
-                    P92_LuaDataSeparieren(Lua_Zeile, sn, Key_in_lua)
+                    ' P92 parses from column 4 of the text starting at position y, so each hit
+                    ' yields the id that follows its own marker.
+                    P92_LuaDataSeparieren(Mid$(Lua_Zeile, y), sn, Key_in_lua)
                     ' A slot already marked "P" keeps that mark. Every other found slot becomes
                     ' "X". sn must lie within Slo_Sta's bounds.
                     If Not (Slo_Sta(sn) = "P") Then Slo_Sta(sn) = "X"
                 End If
             Next
         Loop
+        Finally
         QP_eva.Close()
+        End Try
     End Sub
     ''' <summary>
     ''' The record layout is positional: the name must start in column 1, so the id sits in columns
