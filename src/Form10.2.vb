@@ -81,7 +81,7 @@ Partial Public Class Form10
     C1.Edi_Zeile(38) = "--  --------------------------------------------------------------------------------------------"
     '---------------------------------    Ende EEP-Plugin  ---------------------------------------------
     '-----------------------------------------------------------------------------------------------------------
-    Mid(C1.Edi_Zeile(1), 36, 1) = Chr(169)                      ' platzieren Copyright-Symbol in Zeile 1
+    Mid(C1.Edi_Zeile(1), 42, 1) = Chr(169)                      ' platzieren Copyright-Symbol in Zeile 1
     ' The Mid statement overwrites in place and never changes the string length, so a name longer
     ' than the blank padding after column 19 is cut off at the end of the line.
     Mid(C1.Edi_Zeile(3), 19, Len(C1.EEPAnl_Name)) = C1.EEPAnl_Name
