@@ -66,6 +66,7 @@ Partial Public Class Form10
             ' Reset per row. Only the first KonWeiGem_Ind entries are read later, so older values
             ' need no clearing.
             KonWeiGem_Ind = 0
+            Array.Clear(KonWei_Ind, 0, KonWei_Ind.Length)
 
             For A2 = 0 To 2
 
