@@ -69,6 +69,7 @@ Partial Public Class Form10
         Do
 
             KonKreuzGem_Ind = 0
+            Array.Clear(KonKreuz_Ind, 0, KonKreuz_Ind.Length)
 
             'Zielsignale suchen
 
@@ -488,6 +489,7 @@ Partial Public Class Form10
         Do
 
             KonPaZielGem_Ind = 0
+            Array.Clear(KonPaZiel_Ind, 0, KonPaZiel_Ind.Length)
 
             'Zielsignale suchen
 
