@@ -23,7 +23,7 @@ Partial Public Class Form10
         ind1 = 0
         ' Each plan is compared only with the plans after it. The last plan is never the outer
         ' one, because it has no later plans.
-        Do
+        Do While ind1 <= DiPla_Index - 2
             '               ###############       indexLoop in der ersten Arrayde_dimension von KonGemPaZiel   ###################
 
             P62_TemporaereParameterlisteErstellen(True, DiPla_KonGemPaZiel(ind1), 1)
@@ -47,10 +47,11 @@ Partial Public Class Form10
                         '
                         '
                         P62_TemporaereParameterlisteErstellen(True, DiPla_KonGemPaZiel(ind4), 2)
-                        ' A later plan with no targets clears a match already found in an earlier
-                        ' plan.
+                        ' A later plan with no targets lacks the target, so the target is not
+                        ' recorded.
                         If Temp_Parm2_Ind = 0 Then
                             aktindOK = False
+                            GoTo keinZielGefunden2_HiPlax1xx
                         Else
                             '
                             ind5 = 0
@@ -66,9 +67,9 @@ Partial Public Class Form10
 
                                 ind5 = ind5 + 1             '   nächstes Ziel oder nicht?
                                 If ind5 > Temp_Parm2_Ind - 1 Then
-                                    ' The first non-empty later plan that lacks the target jumps
-                                    ' past the recording. So a target is kept only if no non-empty
-                                    ' later plan is missing it.
+                                    ' The first later plan that lacks the target jumps past the
+                                    ' recording. So a target is kept only if no later plan is
+                                    ' missing it.
                                     GoTo keinZielGefunden2_HiPlax1xx
                                 End If
                             Loop
@@ -95,7 +96,7 @@ keinZielGefunden2_HiPlax1xx:
 
             ind1 = ind1 + 1
 
-        Loop While ind1 <= DiPla_Index - 2
+        Loop
 
         '               ###############    nicht benötigte Ziele jetzt in KonPaZiel  löschen   ################
 
@@ -124,8 +125,9 @@ keinZielGefunden2_HiPlax1xx:
                             End If
                         Next
                         ' Cleared so the first surviving entry starts a new list. If no entry
-                        ' survives, the target list stays Nothing.
+                        ' survives, both lists stay Nothing.
                         DiPla_KonGemPaZiel(ind4) = Nothing
+                        DiPla_KonGemPaZielAOrt(ind4) = Nothing
 
                         '##################        aktuelle Liste der KonPaZiele reorganisieren                 ###################
 
