@@ -666,7 +666,7 @@ Lbl_PFUX2:
         '           ....................................................... Partner-Signal
         C1.Pfu_Zeile(C1.Pfu_Ind) = "         if Plx_KoMaObj[Plx_Index] == " & Chr(34) & "R" & Chr(34) & " then"
         P05_PfuIndErhöhen(1)
-        C1.Pfu_Zeile(C1.Pfu_Ind) = "            Plx_SloPaZi[Plx_KoMaWeg] = Plx_KoMaSlo[Plx_Index]"
+        C1.Pfu_Zeile(C1.Pfu_Ind) = "            Plx_SloPaZi[Plx_KoMaWeg[Plx_Index]] = Plx_KoMaSlo[Plx_Index]"
         P05_PfuIndErhöhen(1)
         C1.Pfu_Zeile(C1.Pfu_Ind) = "         end"
         P05_PfuIndErhöhen(1)
@@ -1503,7 +1503,7 @@ Lbl_PFU85:
         P05_PfuIndErhöhen(1)
         C1.Pfu_Zeile(C1.Pfu_Ind) = "   end"
         P05_PfuIndErhöhen(1)
-        C1.Pfu_Zeile(C1.Pfu_Ind) = "   return Plx_KzgId"
+        C1.Pfu_Zeile(C1.Pfu_Ind) = "   return Plx_KzgID"
         P05_PfuIndErhöhen(1)
         C1.Pfu_Zeile(C1.Pfu_Ind) = "end   "
         P05_PfuIndErhöhen(1)
@@ -1530,7 +1530,7 @@ Lbl_PFU85:
         P05_PfuIndErhöhen(1)
         C1.Pfu_Zeile(C1.Pfu_Ind) = "   end"
         P05_PfuIndErhöhen(1)
-        C1.Pfu_Zeile(C1.Pfu_Ind) = "   return Plx_GEvId"
+        C1.Pfu_Zeile(C1.Pfu_Ind) = "   return Plx_GEvID"
         P05_PfuIndErhöhen(1)
         C1.Pfu_Zeile(C1.Pfu_Ind) = "end   "
         P05_PfuIndErhöhen(1)
