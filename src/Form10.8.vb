@@ -192,9 +192,9 @@ Partial Public Class Form10
             Call P62_TemporaereParameterlisteErstellen(True, DiPla_Weg_W(0, StrecInd), 3)
 
             If Temp_Parm1_Ind = 0 Then
-                ' A section whose first path lists no tracks jumps past the ReDim and the count
-                ' below, so Start_WeiStr is not extended for the following section.
-                GoTo TeilStrecke_Naechste
+                ' A section whose first path lists no tracks skips its paths, but the start entry
+                ' for the next section is still written.
+                GoTo TeilStrecken_Weiter
             End If
 
             ' es muss immer der 1.Weg bei 'Geradeaus' herausgesucht werden
@@ -272,6 +272,9 @@ Partial Public Class Form10
                     Case "N"c
                         ' nicht belegt
                         WeichFunc = 0
+                    Case Nothing
+                        ' nicht belegt
+                        WeichFunc = 0
                     Case Else
                         WeichFunc = CByte(Temp_Parm3(DiPlaInd))
                 End Select
@@ -310,6 +313,9 @@ Partial Public Class Form10
                         ' Kurve
                         WeichFunc = 3
                     Case "N"c
+                        ' nicht belegt
+                        WeichFunc = 0
+                    Case Nothing
                         ' nicht belegt
                         WeichFunc = 0
                     Case Else
