@@ -79,8 +79,10 @@ Partial Public Class Form10
                         Exit For
                     End If
                 Next x
+                StaZi_SlotNr(z) = x
+            Else
+                StaZi_SlotNr(z) = 0
             End If
-            StaZi_SlotNr(z) = x
             z = z + 1
         Loop Until z >= StaZi_Ind
 
@@ -237,8 +239,8 @@ Partial Public Class Form10
             s01 = StaZi_Signal(vsig)
             ' A negative registration track index means there is no separate registration track.
             ' The contact then goes on the distant-signal track of the start signal.
+            VorSigInd = StaZi_GleisIndex(vsig)
             If StaZi_AnmGleisInd(vsig) < 0 Then
-                VorSigInd = StaZi_GleisIndex(vsig)
                 Gleis = EEP_VorSigGleisInd(VorSigInd)
             Else
                 Gleis = StaZi_AnmGleisInd(vsig)
