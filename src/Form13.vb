@@ -121,7 +121,7 @@ Public Class Form13
         Dim _ListReadCode As StreamReader
         Dim _ListReadHinweis As StreamReader
         Dim _Inhalt As String
-        Dim _Anz_Laenge As Byte
+        Dim _Anz_Laenge As Integer
         Dim _Abs As String = Nothing
         Dim _Pfad_Datei As String
         Dim _Merker As Boolean = False
@@ -169,6 +169,7 @@ Public Class Form13
             ' The file is read again from the start because the referenced entry may come before
             ' the referring one. Only one level is followed; a ">" line in the target is taken as
             ' text.
+            _Merker = False
             _ListReadHinweis = New StreamReader(_Pfad_Datei, System.Text.Encoding.Default)
             Do While _ListReadHinweis.Peek() > -1
                 _Inhalt = _ListReadHinweis.ReadLine()
