@@ -130,6 +130,7 @@ Public Class Form14
         DiPla_KzAktiv = New Boolean(0) {}
         DiPla_UrsprZeile = New Short(0) {}
         DiPla_Index = 0
+        DiPla_Dim = 0
 
         ' The caller reads Form14RC: 12 after cancel, 4 after accept.
         Form14RC = 12
@@ -295,6 +296,7 @@ Public Class Form14
         m = 0
         ' The body runs at least once, so row 0 is processed even when AblaufPlanNextIndex is 0.
         Do ' Alle Zeilen
+            KzDiplLoe = False
 
             ProgressStand += ProgressTeil
             ' The cap is needed because a rounded-up share can pass 100, and ProgressBar.Value
@@ -466,10 +468,10 @@ Zielsig_o:
                     If Not Temp_DiPla_ZielSignale(q, Sta) = Short.MaxValue Then
                         'ersten Wert in die WegeIndex-Arrays einsetzen
 
-                        Temp_DiPla_Weg_I(q, Sta) = WeiSt_Gleis(0, 0).ToString("00000")
-                        Temp_DiPla_Weg_K(q, Sta) = CStr(WeiSt_KoPunkt(0, 0))
-                        Temp_DiPla_Weg_W(q, Sta) = CStr(WeiSt_KzWeiWeg(0, 0))
-                        Temp_DiPla_Weg_O(q, Sta) = CStr(WeiSt_KzAnOrt(0, 0))
+                        Temp_DiPla_Weg_I(q, Sta) = WeiSt_Gleis(q, 0).ToString("00000")
+                        Temp_DiPla_Weg_K(q, Sta) = CStr(WeiSt_KoPunkt(q, 0))
+                        Temp_DiPla_Weg_W(q, Sta) = CStr(WeiSt_KzWeiWeg(q, 0))
+                        Temp_DiPla_Weg_O(q, Sta) = CStr(WeiSt_KzAnOrt(q, 0))
 
                         'nun in einer Schleife alle weiteren Werte eintragen
                         For o = 1 To WeiSt_Ind(SigZiel_Ind) - 1
@@ -527,6 +529,7 @@ Start_Beendet:
         End If
 
         With IO.File.OpenText(Pfa)
+            Try
 
             Do While .Peek > -1
                 Dim s As String = .ReadLine
@@ -773,7 +776,9 @@ Start_Beendet:
 
             Loop
 
-            .Close()
+            Finally
+                .Close()
+            End Try
 
             ' A service plan with no lines counts as a read error, like a missing file.
             If Temp_Dipla_Index = 0 Then KzF = True
@@ -783,6 +788,7 @@ Start_Beendet:
         ' A second pass over the same file collects only GleisID lines. That array grows ten
         ' elements at a time.
         With IO.File.OpenText(Pfa)
+            Try
 
 
             Do While .Peek > -1
@@ -804,7 +810,9 @@ Start_Beendet:
 
             Loop
 
-            .Close()
+            Finally
+                .Close()
+            End Try
         End With
 
     End Sub
