@@ -154,9 +154,9 @@ Public Class Form16
     Private Sub TextBox1_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles TextBox1.Validating
         Dim KzF As Boolean = False
 
-        ' The first Validating call only unlocks TextBox2. It reports no error, whatever TextBox1
-        ' holds.
-        If KzStart Then ' Erstmalig wird Routine durchlaufen
+        ' A first Validating call with an empty TextBox1 only unlocks TextBox2. It reports no
+        ' error.
+        If KzStart AndAlso Me.TextBox1.Text = Nothing Then ' Erstmalig wird Routine durchlaufen
             KzStart = False
             TextBox2.Enabled = True
             Exit Sub
@@ -288,6 +288,7 @@ Err16:
 
     Private Sub P10_KreuzungAufnehmen(ByRef KzF As Boolean)
         Dim i As Int16 ' Schleifenparameter
+        Dim NeuNr As Int16 = 1 ' Nummer der neuen Kreuzung
 
         KzF = False
 
@@ -297,6 +298,7 @@ Err16:
         '----------------------------------------
 
         For i = 0 To C1.Kreuz_Ind - 1
+            If C1.Kreuz_IDNr(i) >= NeuNr Then NeuNr = C1.Kreuz_IDNr(i) + 1
             ' Rejects a pair already recorded in either order. For example, 12/7 matches an
             ' existing 7/12.
             If (C1.Kreuz_GleisId1(i) = GlID1 Or C1.Kreuz_GleisId2(i) = GlID1) _
@@ -338,15 +340,15 @@ Err16:
 
         ' Eintragungen in die Eingangstabellen 
         If C1.EEP_Kreuzung1Nr(GlInd1) = 0 Then
-            C1.EEP_Kreuzung1Nr(GlInd1) = C1.Kreuz_Ind + 1
+            C1.EEP_Kreuzung1Nr(GlInd1) = NeuNr
         Else
-            C1.EEP_Kreuzung2Nr(GlInd1) = C1.Kreuz_Ind + 1
+            C1.EEP_Kreuzung2Nr(GlInd1) = NeuNr
         End If
 
         If C1.EEP_Kreuzung1Nr(GlInd2) = 0 Then
-            C1.EEP_Kreuzung1Nr(GlInd2) = C1.Kreuz_Ind + 1
+            C1.EEP_Kreuzung1Nr(GlInd2) = NeuNr
         Else
-            C1.EEP_Kreuzung2Nr(GlInd2) = C1.Kreuz_Ind + 1
+            C1.EEP_Kreuzung2Nr(GlInd2) = NeuNr
         End If
 
 
@@ -354,7 +356,7 @@ Err16:
         ' Kreuzungen -> Neuer Eintrag
         '------------------------------------------
 
-        C1.P37_KreuzungenHinzufügen(C1.Kreuz_Ind + 1, GlInd1, GlInd2)
+        C1.P37_KreuzungenHinzufügen(NeuNr, GlInd1, GlInd2)
 
         Form2.KzVeraendert = True
 
@@ -439,6 +441,7 @@ Err16:
             Temp_Kreuz_SymPosLOY(Temp_Kreuz_Ind) = C1.Kreuz_SymPosLOY(i)
             Temp_Kreuz_SymPosRUX(Temp_Kreuz_Ind) = C1.Kreuz_SymPosRUX(i)
             Temp_Kreuz_SymPosRUY(Temp_Kreuz_Ind) = C1.Kreuz_SymPosRUY(i)
+            Temp_Kreuz_SlotNr(Temp_Kreuz_Ind) = C1.Kreuz_SlotNr(i)
             Temp_Kreuz_Ind += 1
             ' Each array grows by one after every entry, so its upper bound stays one past the
             ' last used slot. Temp_Kreuz_Dim ends equal to the number of rows kept.
@@ -493,6 +496,7 @@ Weiter:
             C1.Kreuz_SymPosLOY(C1.Kreuz_Ind) = Temp_Kreuz_SymPosLOY(i)
             C1.Kreuz_SymPosRUX(C1.Kreuz_Ind) = Temp_Kreuz_SymPosRUX(i)
             C1.Kreuz_SymPosRUY(C1.Kreuz_Ind) = Temp_Kreuz_SymPosRUY(i)
+            C1.Kreuz_SlotNr(C1.Kreuz_Ind) = Temp_Kreuz_SlotNr(i)
             C1.Kreuz_Ind += 1
             If C1.Kreuz_Ind > C1.Kreuz_Dim Then
                 C1.Kreuz_Dim += 1

@@ -83,7 +83,8 @@ Public Class KreuzungsTests
                                Dialoge.Klicken(CType(dlg, Form17).Button2)
                            ElseIf f16 IsNot Nothing AndAlso Not Laeuft Then
                                Dim Schritte As Action() = {
-                                   Sub() Eingeben(f16.TextBox1, ""),           ' first pass unlocks only
+                                   Sub() Eingeben(f16.TextBox1, "99", f16.ListView1),   ' the first pass checks an ID
+                                   Sub() Eingeben(f16.TextBox1, ""),           ' an empty first pass unlocks only
                                    Sub() Eingeben(f16.TextBox1, "", f16.ListView1),     ' to the list, not into Gleis-Id 2
                                    Sub() Eingeben(f16.TextBox1, "x", f16.ListView1),
                                    Sub() Eingeben(f16.TextBox1, "99", f16.ListView1),
@@ -121,7 +122,7 @@ Public Class KreuzungsTests
             Dim f2 = Hauptfenster(d)
             Importieren(d, f2, "PEX_Strecke")
             f2.IndividuelleKreuzungenBearbeitenToolStripMenuItem.PerformClick()
-            Assert.Equal({"E-E16-TB011", "E-E16-TB012", "E-E16-TB013", "E-E16-TB014", "E-E16-P1001"}, d.Codes)
+            Assert.Equal({"E-E16-TB013", "E-E16-TB011", "E-E16-TB012", "E-E16-TB013", "E-E16-TB014", "E-E16-P1001"}, d.Codes)
             Assert.Equal(1S, Kreuz_Ind)
             f2.Close()
         End Using
