@@ -658,8 +658,8 @@ Partial Public Class Form2
         TempAlt2 = System.Int16.MaxValue
         ' The literal 32767 here equals the Int16.MaxValue used above, so both must change
         ' together if the marker value ever changes.
-        If ZielSignalInd(1) <> 32767 Then TempAlt1 = StartSignalInd
-        If ZielSignalInd(2) <> 32767 Then TempAlt2 = StartSignalInd
+        If ZielSignalInd(1) <> 32767 Then TempAlt1 = ZielSignalInd(1)
+        If ZielSignalInd(2) <> 32767 Then TempAlt2 = ZielSignalInd(2)
         TempZiel1 = ZielSignalInd(0)
         ' In standard-route mode, when KzErstVerw is False, only direction, delay, priority and
         ' speed are refilled from the first service plan row. The group boxes are not unlocked and
