@@ -249,7 +249,7 @@ Partial Public Class Form2
         Dim xFarbe As Color
         Dim xBr, SchMi, I As Byte
         Dim Fonts As Byte
-        Dim KzFarbeSave As Char
+        Static KzFarbeSave As Char
 
         If KzFarbe <> "X" Then
           KzFarbeSave = KzFarbe
@@ -299,10 +299,18 @@ Partial Public Class Form2
         xBrush = New System.Drawing.SolidBrush(Color.Black)
 
         xRec = New Rectangle(0, 0, xBr, SchMi)
-        aGr.FillRectangle(New System.Drawing.SolidBrush(xFarbe), xRec)
+        Using xFillBrush As New System.Drawing.SolidBrush(xFarbe)
+            aGr.FillRectangle(xFillBrush, xRec)
+        End Using
         aGr.DrawString(xStr, xFont, xBrush, xRec)
         aGr.TextRenderingHint = System.Drawing.Text.TextRenderingHint.SingleBitPerPixelGridFit
         G.DrawImage(aBit, StaZi_SymPosLOX(Sig), StaZi_SymPosLOY(Sig), xBr, SchMi)
+
+        G.Dispose()
+        aGr.Dispose()
+        aBit.Dispose()
+        xFont.Dispose()
+        xBrush.Dispose()
 
         PictureBox1.Image = B
 
@@ -590,7 +598,7 @@ Partial Public Class Form2
 
             ' KzZielErr is checked at the top of the loop, so the row that reaches the chosen
             ' destination is still added to StdAktZeilen before the loop ends.
-            If ZielSignalStr = ZielID Then KzZielErr = True
+            If StdWeg_Ziel(I) = ZielID Then KzZielErr = True
 
             StdAktZeilen(StdAktZeilen_Ind) = StdWeg_VorhZeile(I)
             StdAktZeilen_Ind = StdAktZeilen_Ind + 1
