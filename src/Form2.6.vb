@@ -41,9 +41,9 @@ Partial Public Class Form2
                                C1.Temp_Parm1_Dim = C1.Temp_Parm1_Dim + 1
                                ReDim Preserve C1.Temp_Parm1(C1.Temp_Parm1_Dim)
                             End If
-                            i = i + 1
+                        Else
+                            C1.Temp_Parm1(C1.Temp_Parm1_Ind) = C1.Temp_Parm1(C1.Temp_Parm1_Ind) + Mid$(s, i, 1)
                         End If
-                        C1.Temp_Parm1(C1.Temp_Parm1_Ind) = C1.Temp_Parm1(C1.Temp_Parm1_Ind) + Mid$(s, i, 1)
                     Next i
                     ' After a non-empty string, Ind points to a fresh empty slot, so the next call
                     ' with KzNeu = False starts a new field instead of extending the last one. An
@@ -67,9 +67,9 @@ Partial Public Class Form2
                                C1.Temp_Parm2_Dim = C1.Temp_Parm2_Dim + 1
                                ReDim Preserve C1.Temp_Parm2(C1.Temp_Parm2_Dim)
                             End If
-                            i = i + 1
+                        Else
+                            C1.Temp_Parm2(C1.Temp_Parm2_Ind) = C1.Temp_Parm2(C1.Temp_Parm2_Ind) + Mid$(s, i, 1)
                         End If
-                        C1.Temp_Parm2(C1.Temp_Parm2_Ind) = C1.Temp_Parm2(C1.Temp_Parm2_Ind) + Mid$(s, i, 1)
                     Next i
                     If Not Len(s) = 0 Then
                        C1.Temp_Parm2_Ind = C1.Temp_Parm2_Ind + 1
@@ -83,16 +83,16 @@ Partial Public Class Form2
                          C1.Temp_Parm3_Ind = 0
                          C1.Temp_Parm3_Dim = 1
                      End If
-                     For i = 1 To Len(Trim(s))
+                     For i = 1 To Len(s)
                          If Mid$(s, i, 1) = "," Then
                             C1.Temp_Parm3_Ind = C1.Temp_Parm3_Ind + 1
                             If C1.Temp_Parm3_Ind > C1.Temp_Parm3_Dim Then
                                C1.Temp_Parm3_Dim = C1.Temp_Parm3_Dim + 1
                                ReDim Preserve C1.Temp_Parm3(C1.Temp_Parm3_Dim)
                             End If
-                            i = i + 1
+                        Else
+                            C1.Temp_Parm3(C1.Temp_Parm3_Ind) = C1.Temp_Parm3(C1.Temp_Parm3_Ind) + Mid$(s, i, 1)
                         End If
-                        C1.Temp_Parm3(C1.Temp_Parm3_Ind) = C1.Temp_Parm3(C1.Temp_Parm3_Ind) + Mid$(s, i, 1)
                     Next i
                     If Not Len(s) = 0 Then
                        C1.Temp_Parm3_Ind = C1.Temp_Parm3_Ind + 1
@@ -113,9 +113,9 @@ Partial Public Class Form2
                                C1.Temp_Parm4_Dim = C1.Temp_Parm4_Dim + 1
                                ReDim Preserve C1.Temp_Parm4(C1.Temp_Parm4_Dim)
                             End If
-                            i = i + 1
+                        Else
+                            C1.Temp_Parm4(C1.Temp_Parm4_Ind) = C1.Temp_Parm4(C1.Temp_Parm4_Ind) + Mid$(s, i, 1)
                         End If
-                        C1.Temp_Parm4(C1.Temp_Parm4_Ind) = C1.Temp_Parm4(C1.Temp_Parm4_Ind) + Mid$(s, i, 1)
                      Next i
                      If Not Len(s) = 0 Then
                        C1.Temp_Parm4_Ind = C1.Temp_Parm4_Ind + 1
@@ -254,6 +254,10 @@ Partial Public Class Form2
         End If
 
         P30A_DienstplanSignalStellungen(kmh, SigTyp, SigKzFahrt, KzFunktion)
+
+        If Bu30RC > 7 Then
+           Exit Sub
+        End If
 
         P40_AblaufplanUebernehmenUndAnzeigen()
 

@@ -160,7 +160,14 @@ Public Class HauptfensterTests
             f2.Button12.PerformClick()
             Eingeben(f2.TextBox2, "1")
             f2.Button18.PerformClick()
-            Assert.Equal({"E-E02-P2301", "E-E02-P2302", "E-E02-BU181"}, d.Codes)
+            Eingeben(f2.TextBox2, "2")
+            f2.Button18.PerformClick()
+            f2.Button23.PerformClick()
+            f2.RadioButton2.Checked = True
+            f2.TextBox7.Text = "5"                      ' priority above 2
+            f2.Button10.PerformClick()
+            Assert.Empty(Zeilen(f2))
+            Assert.Equal({"E-E02-P2301", "E-E02-P2302", "E-E02-BU181", "E-E02-P3011"}, d.Codes)
             Assert.Equal("Signal  [9]  nicht bekannt!", d.Texte(1).Trim())
             f2.Close()
         End Using
