@@ -29,6 +29,11 @@ Partial Public Class Form2
             Fehl_Detail = True
             GoTo Rücksprung
         End If
+        If Auswahl_Art = "E" AndAlso AbPla_Ind = 0 Then 'Freigabe Restliche: Prüfen ob schon Erste
+            Fehl_Code = "E-E02-P3106"
+            KzFehl = True
+            GoTo Rücksprung
+        End If
         For Jnn = 0 To AbPla_Ind - 1
             If AbPla_StartSig(Jnn) = Sid Then
                 Select Case Auswahl_Art                     'Prüfung: Signal = Startsig. auf Fahrstr., Zug od. Route mehrmals
@@ -42,7 +47,7 @@ Partial Public Class Form2
                             Fehl_Inserts(1) = (Jnn + 1).ToString
                             GoTo Rücksprung
                         End If
-                        If Trim(Label3.Text) = "Alle" Then
+                        If AbPla_Auswahl_Key(Jnn) = "Alle" Then
                             KzFehl = True
                             Fehl_Code = "E-E02-P3108"
                             Fehl_Inserts(0) = Auswahl_Key
