@@ -48,7 +48,6 @@ Partial Public Class Form2
         Dim Bez_Ind As Short
         Dim ax1, ax2, ax3, ax4 As Short
         Dim ZugBez As String
-        Dim DiPlaIndOld As Short
 
         ' For an automatic command, DiPlaZeilen holds a single DiPla index. That row is switched
         ' off directly and no use counts are changed.
@@ -106,14 +105,10 @@ DiPlaDeaktivieren:
                 ' Characters 2 to 5 of the start signal and of target slot 0 form the key that is
                 ' compared against Zug.
                 ZugBez = Mid(C1.StaZi_Signal(C1.DiPla_StartSignalInd(Ind)), 2, 4) + "," + Mid(C1.StaZi_Signal(C1.DiPla_ZielSignale(0, Ind)), 2, 4)
-                ' The search runs up to and including Bez_Ind. Zug was ReDimmed to that upper
-                ' bound, so the last slot exists but stays empty.
-                For DiPlaIndOld = 0 To Bez_Ind
-                    If Zug(DiPlaIndOld) = ZugBez Then
-                        C1.DiPla_KzAktiv(Ind) = False
-                        Exit For
-                    End If
-                Next DiPlaIndOld
+                ' Only the rows of the connection whose count dropped to zero are deactivated.
+                If Zug(ax4) = ZugBez Then
+                    C1.DiPla_KzAktiv(Ind) = False
+                End If
 
             Next ax3
 
