@@ -58,7 +58,7 @@ Partial Public Class Form2
     Protected Overrides Sub OnLoad(ByVal e As EventArgs)
 
         With OpenFileDialog1
-            .DefaultExt = "prx"
+            .DefaultExt = "pex"
             .Filter = "PlanEx_Easy-Anlagen-Dateien (*.pex)|*.pex"
             .CheckFileExists = True
             .InitialDirectory = Pfad_PlanEx & "Anlagen_100\"
