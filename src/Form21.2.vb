@@ -115,6 +115,7 @@ Partial Public Class Form21
                      ' to full.
                      If KzFehler = True Or C1.KzFehler = True Then
                         ProgressBar1.Value = 100
+                        .Close()
                         Exit Sub
                      End If
 
@@ -540,6 +541,7 @@ Partial Public Class Form21
             Next
             Kol_WeicheKey = Kol_WeicheKey + 1
          Loop While Kol_WeicheKey < Kol_Ind
+         If Kol_WeicheKey >= Kol_Ind Then GoTo NaechsterGK3
 KollektorGefunden:
          ' Every slot of the found collector is checked for a track of type S. Matches fill the
          ' legs in slot order, and the first match supplies the signal angle.
@@ -561,6 +563,7 @@ KollektorGefunden:
             Next
             Kol_Ziel_Ind = Kol_Ziel_Ind + 1
          Loop While Kol_Ziel_Ind < 13
+NaechsterGK3:
          LaufInd = LaufInd + 1
       Loop While LaufInd < GK3_Ind
 
