@@ -89,7 +89,7 @@ Partial Public Class Form21
             '+++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++
             '++ nächste Adresse bei max. 'Gleislaenge' Elementen im Rasterfeld speichern        ++
             '+++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++
-            For GV_Ind = 1 To Laenge
+            For GV_Ind = 1 To Min(Laenge, 100)
                 ' A straight track lying exactly on an axis steps one unit in X or Y without P07.
                 ' Straight tracks at any other angle, and every curved track, go through P07 with
                 ' a step length of 1.
@@ -273,7 +273,7 @@ Partial Public Class Form21
                 Dim TextX As String = "Gls=nnnnnn,Step=nnn,X=nnnnnn.nnnn,Y=nnnnnn.nnnn"
                 Mid$(TextX, 5, 6) = Ind1.ToString("000000")
                 Mid$(TextX, 17, 3) = (GV_Ind).ToString("000")
-                Dim Rund As Integer = GV_X(Ind1, GV_Ind)
+                Dim Rund As Single = GV_X(Ind1, GV_Ind)
                 ' The negative format has one digit fewer so that the minus sign fits the
                 ' 11-character field. Example: -12.3 becomes "-00012.3000".
                 If Rund < 0 Then

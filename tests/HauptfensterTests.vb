@@ -185,6 +185,18 @@ Public Class HauptfensterTests
     End Sub
 
     <Fact>
+    Public Sub Anlage_mit_einem_Gleis_ueber_100_wird_eingelesen()
+        Using d As New Dialoge
+            Dim f2 = Hauptfenster(d)
+            Dim Strecke = File.ReadAllText(AnlagenOrdner() & "PEX_Strecke.anl3")
+            File.WriteAllText(AnlagenOrdner() & "PEX_Lang.anl3", New Text.RegularExpressions.Regex("Laenge=""5000""").Replace(Strecke, "Laenge=""15000""", 1))
+            Importieren(d, f2, "PEX_Lang")
+            Assert.True(File.Exists(PexOrdner() & "PEX_Lang.pex"))
+            f2.Close()
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub Laden_mit_unbekanntem_Signal_listet_es_in_Form11()
         Using d As New Dialoge
             Dim Liste As String() = Nothing
