@@ -294,6 +294,7 @@ Ablauf_Verzweigung:
         SigParm_EEP_VorSigPos(SigParm_Ind) = EEP_VorSigPos(x)
         SigParm_EEP_SignalKeyId(SigParm_Ind) = C1.EEP_SignalKeyId(x)
         SigParm_EEP_SignalRicht(SigParm_Ind) = EEP_SignalRicht(x)
+        SigParm_EEP_SignalRiAend(SigParm_Ind) = EEP_SignalRiAend(x)
         SigParm_EEP_SignalLage(SigParm_Ind) = ZielVerbInd
         SigParm_EEP_SignalName(SigParm_Ind) = C1.EEP_SignalName(x)
         SigParm_EEP_SigWeiKontZiel(SigParm_Ind) = C1.EEP_SigWeiKontZiel(x)
@@ -452,7 +453,7 @@ Ablauf_Verzweigung:
                 Empty(TempVorhanden) = C1.EEP_KeyId(GleisInd)
                 Ungleich(TempVorhanden) = 0
                 GleisID(TempVorhanden) = 0
-                i_GleisInd(TempVorhanden) = 0
+                i_GleisInd(TempVorhanden) = GleisInd
                 TempVorhanden = TempVorhanden + 1
                 ' The arrays grow by one slot per new key, so index TempVorhanden is always in
                 ' bounds for the next new key.
