@@ -170,16 +170,18 @@ Partial Public Class Form21
         If EEP_GleisTyp(tabIndex) = "K" Then
 
             P54_StaZiTabelleZuordnen(tabIndex, gi, GleisID)
-            SigId = StaZi_PartSig(gi)
+            If gi < StaZi_Ind Then
+                SigId = StaZi_PartSig(gi)
 
 
-            ' Ermittels der Gleis-ID
-            For JJ = 0 To StaZi_Ind - 1
-                If SigId = StaZi_Signal(JJ) Then
-                    tabIndex = StaZi_GleisIndex(JJ)
-                    Exit For
-                End If
-            Next JJ
+                ' Ermittels der Gleis-ID
+                For JJ = 0 To StaZi_Ind - 1
+                    If SigId = StaZi_Signal(JJ) Then
+                        tabIndex = StaZi_GleisIndex(JJ)
+                        Exit For
+                    End If
+                Next JJ
+            End If
 
             FuP_GleisID(FuP_Ind) = C1.EEP_GleisId(tabIndex)
         End If
@@ -452,8 +454,8 @@ WeiterMP52:
             ProgressBar1.Refresh()
 
             ' Test auf Zielsignal-Funktion
-            If StaZi_Signal(SIx) = StaZi_Signal(ZSigIx) Then GoTo WSSVTPF_Next_ZSigIX
 WSSVTPF_Loop_ZSigIx:
+            If StaZi_Signal(SIx) = StaZi_Signal(ZSigIx) Then GoTo WSSVTPF_Next_ZSigIX
             ' Only signals with the same function flag as the start signal are tried as targets.
             If StaZi_SigKzFunc(ZSigIx) <> KzBedingung Then GoTo WSSVTPF_Next_ZSigIX
 
