@@ -492,8 +492,8 @@ Partial Public Class Form21
             Button2.Cursor = Cursors.No
             Exit Sub
         End If
-        ' fc 5 or 6 skips saving below, yet still takes the Case < 7 branch, which enables Button2
-        ' with the continue-anyway text.
+        ' fc 5 and above skips saving below and takes the Case Else branch, which leaves Button2
+        ' disabled.
         P02_HinweisSchwereErmitteln(fc)
         'falls fc > 4 weist die Anlage Fehler auf, die eine Weiterverarbeitung verhindern;
         'dann wird die Anlage nicht gespeichert.
@@ -523,10 +523,10 @@ Partial Public Class Form21
             Button1.ForeColor = System.Drawing.Color.Black
             Button1.Enabled = True
             Button1.Cursor = Cursors.Hand
-            ' Only reached when hints exist. fc 7 and above leaves Button2 disabled and exits, so
+            ' Only reached when hints exist. fc 5 and above leaves Button2 disabled and exits, so
             ' the enabling code at the end of the method never runs.
             Select Case fc
-                Case Is < 7
+                Case Is < 5
                     Button2.BackColor = System.Drawing.Color.Lime
                     Button2.ForeColor = System.Drawing.Color.Black
                     Button2.Enabled = True
@@ -544,7 +544,7 @@ Partial Public Class Form21
             End Select
         End If
 
-        ' Reached with no hints, or with hints below 7.
+        ' Reached with no hints, or with hints below 5.
         Button2.BackColor = System.Drawing.Color.Lime
         Button2.ForeColor = System.Drawing.Color.Black
         Button2.Enabled = True
