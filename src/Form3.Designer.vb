@@ -139,7 +139,6 @@ Partial Class Form3
         '
         Me.Button3.BackColor = System.Drawing.Color.Gainsboro
         Me.Button3.Cursor = System.Windows.Forms.Cursors.Hand
-        Me.Button3.DialogResult = System.Windows.Forms.DialogResult.Cancel
         Me.Button3.Font = New System.Drawing.Font("Arial", 9.75!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.Button3.ForeColor = System.Drawing.Color.Gray
         Me.Button3.Location = New System.Drawing.Point(28, 409)

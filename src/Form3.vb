@@ -151,17 +151,21 @@ N05:
         Button1.Cursor = System.Windows.Forms.Cursors.Hand
         Button1.BackColor = Color.Lime
         Button1.ForeColor = Color.Black
-        Button2.Enabled = True
-        Button2.Cursor = System.Windows.Forms.Cursors.Hand
-        Button2.BackColor = Color.Lime
-        Button2.ForeColor = Color.Black
+        ' With mandatory options Schließen stays disabled and the dialog stays open, so an option
+        ' must still be chosen.
+        Dim Pflicht As Boolean = (Fehl_KzOpt1 Or Fehl_KzOpt2 Or Fehl_KzOpt3) And (Fehl_OptKann = False)
+        If Not Pflicht Then
+            Button2.Enabled = True
+            Button2.Cursor = System.Windows.Forms.Cursors.Hand
+            Button2.BackColor = Color.Lime
+            Button2.ForeColor = Color.Black
+        End If
         Button3.Enabled = False
         Button3.Cursor = System.Windows.Forms.Cursors.Hand
         Button3.BackColor = Color.Silver
         Button3.ForeColor = Color.Gray
-        ' Closing here ends the dialog even after returning from details. Button3 also carries
-        ' DialogResult Cancel.
-        Me.Close()
+        ' Closing here ends the dialog after returning from details.
+        If Not Pflicht Then Me.Close()
     End Sub
 
     Private Sub Button4_Click(sender As Object, e As EventArgs) Handles Button4.Click
@@ -328,7 +332,7 @@ N05:
         '#GUI:		
         Dim Txt As String = ""
         Dim Det2 As String
-        Dim Laenge As Byte						'1 Textlänge
+        Dim Laenge As Integer						'1 Textlänge
         Dim KzDet As Boolean = False
         Dim DetPfad As String
 
@@ -360,8 +364,7 @@ N05:
                 End If
                 ' Laenge is one more than the text length after position 12, and Mid cuts it to
                 ' the line end. For example, a trimmed length of 30 gives 19, which returns
-                ' characters 13 to 30. As a Byte it overflows for trimmed lines longer than 266
-                ' characters.
+                ' characters 13 to 30.
                 Laenge = Len(RTrim(DTab)) - 11
                 Txt = Txt + Mid(DTab, 13, Laenge)
                 KzDet = True
@@ -381,6 +384,7 @@ N05:
         End If
 
         'Erst den Sekundär-Eintrag vorsehen
+        KzDet = False
 
         Dim Det2n As New System.IO.StreamReader(DetPfad, System.Text.Encoding.Default)
         '		'1 Detailsätze

@@ -10,7 +10,7 @@ Friend NotInheritable Class Dialoge
     ''' <summary>Each message's text, with its inserts, and, where asked for, its details.</summary>
     Public ReadOnly Texte As New List(Of String), Details As New List(Of String)
     Public DetailsZeigen As Boolean
-    ''' <summary>Option button of Form3 to press for a code (4, 5 or 6); else Schließen.</summary>
+    ''' <summary>Button of Form3 to press for a code (3 Zurück, 4 to 6 options, 7); else Schließen.</summary>
     Public ReadOnly Antwort As New Dictionary(Of String, Integer)
     ''' <summary>Paths to choose, in turn, in the file dialogs (Mono's own dialog form).</summary>
     Public ReadOnly Dateien As New Queue(Of String)
@@ -41,8 +41,8 @@ Friend NotInheritable Class Dialoge
             Dim k As Integer, b As Button = Nothing
             If Antwort.TryGetValue(m.TextBox1.Text, k) Then b = CType(m.Controls.Find("Button" & k, True)(0), Button)
             If b IsNot Nothing AndAlso b.Visible AndAlso b.Enabled Then
-                Klicken(b)                          ' a choice that leaves the message open (7) is
-                If k = 7 Then Offen = m             ' followed by Schließen
+                Klicken(b)                          ' a choice that leaves the message open (7, or 3:
+                If k = 7 OrElse k = 3 Then Offen = m ' Zurück from the details) is followed by Schließen
             ElseIf m.Button2.Enabled Then
                 Klicken(m.Button2)
             Else

@@ -22,7 +22,8 @@ Public Class ImportTests
 
             f2 = PEX100.My.MyProject.Forms.Form2
             f2.Show()
-            d.Antwort("F-E02-P0701") = 4                            ' neu aufbauen: Ja
+            d.Antwort("F-E02-P0701") = 3                            ' Zurück from the details, then
+            d.DetailsZeigen = True                                  ' the option it needs: Ja
             d.Antwort("F-E21-BU021") = 4                            ' wieder herstellen: Ja
             d.Dateien.Enqueue(AnlagenOrdner() & "PEX_Weiche.anl3")
             f2.EEPAnlageBestimmenToolStripMenuItem.PerformClick()
