@@ -98,9 +98,8 @@ Button1_Ende:
             TabSigName(Index_Neu) = TempSigName(Index_Neu)
         Next
 
-        ' The count drops by exactly one, which holds only while each name occurs once in the
-        ' table. Button1 rejects duplicates to keep it so.
-        TabSig_Ind -= 1
+        ' The count becomes the number of entries kept.
+        TabSig_Ind = TempSigInd
 
 
         Call P11_AusgeschlGleisstileAnzeigen()
@@ -267,7 +266,7 @@ Button1_Ende:
 
             Fehl_Art = "E"c
             Fehl_Code = "E-E07-P0603"
-            Fehl_Inserts(0) = Pfad_EEP & "Signale\Signale"
+            Fehl_Inserts(0) = Pfad_EEP_Unp & "Signale\Signale"
             Fehl_Detail = False
             Call P99_FehlerBehandlung()
 
@@ -284,7 +283,7 @@ Button1_Ende:
             Fehl_Art = "E"c
             Fehl_Code = "E-E07-P0604"
             Fehl_Detail = False
-            Fehl_Inserts(0) = Pfad_EEP & "Signale\Signale"
+            Fehl_Inserts(0) = Pfad_EEP_Unp & "Signale\Signale"
             Call P99_FehlerBehandlung()
 
             C1.KzFehler = True
@@ -329,9 +328,9 @@ Button1_Ende:
 
             For Index2 = 1 To Len(Signale(Index))
 
-                ' Only a lowercase ".ini" ends the name. Example: "Ks_Signal.ini" becomes
+                ' A ".ini" in any case ends the name. Example: "Ks_Signal.ini" becomes
                 ' "Ks_Signal".
-                If Mid(Signale(Index), Index2, 4) = ".ini" Then
+                If UCase(Mid(Signale(Index), Index2, 4)) = ".INI" Then
                     Exit For
                 End If
 
@@ -350,7 +349,7 @@ Button1_Ende:
         Dim ListItem As ListViewItem
         Dim Index As Int16
 
-        If SignaleAnz Then
+        If SignaleAnz >= 0 Then
 
             With ListView1
 
