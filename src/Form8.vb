@@ -469,8 +469,8 @@ Public Class Form8
 
         ' P01_FormFelderFuellen adds the items in the order of UserAnlOrdner from index 0, so
         ' SelectedIndex picks the matching entry. The chosen folder is appended to
-        ' Pfad_EEP_Anlagen_Akt with a trailing backslash.
-        Pfad_EEP_Anlagen_Akt = Pfad_EEP_Anlagen_Akt & _
+        ' Pfad_EEP_Anlagen_Reg with a trailing backslash and kept in Pfad_EEP_Anlagen_Akt.
+        Pfad_EEP_Anlagen_Akt = Pfad_EEP_Anlagen_Reg & _
              UserAnlOrdner(ComboBox1.SelectedIndex) & "\"
 
     End Sub
