@@ -224,7 +224,7 @@ Partial Public Class Form10
             ProgressBar1.Value = 62
             Label5.Text = "Syncronisation Wiederaufsatz-Möglichkeit"
             Me.Refresh()
-            P47_SlotUpdateWiederaufsatz() 'Issue 226 (Wiederaufsatz)
+            P47_SlotUpdateWiederaufsatz()
 
             ProgressBar1.Value = 64
             Label5.Text = "Lua-Skripte speichern"
