@@ -6,7 +6,7 @@ Module Module1
 
     Public Sub Manifest()
         Try
-            C1.SetWindowToForeground(Win32Api.Word)
+            C1.SetWindowToForeground(Win32Api.ProzessName)
         Catch ex As EntryPointNotFoundException
         Catch ex As DllNotFoundException
         End Try

@@ -5,7 +5,7 @@ Imports System.Runtime.InteropServices
 ''' change.
 ''' </summary>
 Public Class Win32Api
-    Public Const Word As String = "PEX100"
+    Public Const ProzessName As String = "PEX100"
 
     ''' <summary>
     ''' Retrieves a handle to the top-level window whose class name and window name match the specified strings.
