@@ -31,7 +31,7 @@ Partial Public Class C1
         If f <> "" Then
             ' Single.TryParse reads with the current culture, so the comma is taken as the
             ' decimal separator there. Text that cannot be read sets the error flag.
-            If Not Single.TryParse(f, F1) OrElse F1 < GLow Or F1 > GHigh Then
+            If Not Single.TryParse(f, F1) OrElse F1 < GLow OrElse F1 > GHigh Then
                 KzFehl = True
             Else
             End If

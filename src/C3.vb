@@ -1158,8 +1158,9 @@ Gefunden:
 
     ''' <summary>
     ''' Once the [EEPLuaData] header has appeared on this or an earlier line, every line containing
-    ''' "DS_" plus the start slot and no further digit has the value after its next = " reset. With slot 3, DS_3 = "1"
-    ''' becomes DS_3 = "0". Lines without a match come back unchanged.
+    ''' "DS_" plus the start slot and no further digit has the value after its next = " reset. With
+    ''' slot 3, DS_3 = "1" becomes DS_3 = "0", and DS_30 is left. Lines without a match come back
+    ''' unchanged.
     ''' </summary>
     Public Shared Sub P33_StatusSuchenUndAustauschen(ByVal LuaSatzAlt As String, ByRef LuaSatzNeu As String, ByRef KzLuaDate As Boolean)
 

@@ -541,7 +541,8 @@ Partial Public Class Form21
             Next
             Kol_WeicheKey = Kol_WeicheKey + 1
          Loop While Kol_WeicheKey < Kol_Ind
-         If Kol_WeicheKey >= Kol_Ind Then GoTo NaechsterGK3
+         ' Reached only when no collector holds the signal track: on to the next GK3 entry.
+         GoTo NaechsterGK3
 KollektorGefunden:
          ' Every slot of the found collector is checked for a track of type S. Matches fill the
          ' legs in slot order, and the first match supplies the signal angle.
