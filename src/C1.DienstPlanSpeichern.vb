@@ -348,7 +348,8 @@ Partial Public Class C1
 
             If Slo_Sta(DiPlaInd) = "P" Then 'Planzeile
                 Mid(Buffer, 9, 4) = DiPlaInd.ToString("0000")
-                Mid(Buffer, 21, 1) = CStr(Slo_Obj(DiPlaInd))
+                Mid(Buffer, 21, 1) = CStr(Slo_Sta(DiPlaInd))
+                Mid(Buffer, 30, 1) = CStr(Slo_Obj(DiPlaInd))
                 Mid(Buffer, 36, 3) = Slo_Ind(DiPlaInd).ToString("000")
                 ' The template ends at column 63, so the key field is 20 characters wide and a
                 ' longer key is cut off. Mid never lengthens the string.

@@ -73,14 +73,17 @@ Partial Public Class C1
                         ' *** Schleife zum Auffinden der von 'I' verschiedenen 'Y'-Fahrstrassen-Zeilen. ***************
                         ' *********************************************************************************************
                         Dim DiPla_Z As Short = 0
-                        While DiPla_Z <= DiPla_Index
+                        While DiPla_Z < DiPla_Index
                             If Not (DiPla_StartSignalInd(DiPla_Z) = ZielSignalIndex) Then
                             Else
                                 ' No selection comparison is made when either row index is 0.
                                 If Zaehler_I = 0 Or DiPla_Z = 0 Then
+                                    GoTo BrauchtKeineAnzeige
                                 Else
                                     ' A selection type of "A" on either row counts as a conflict
-                                    ' without calling P11.
+                                    ' without calling P11, and P12A lists both rows as "Alle Züge".
+                                    Signal_I = Nothing
+                                    Signal_Y = Nothing
                                     If (DiPla_Auswahl_Art(Zaehler_I) = "A" Or DiPla_Auswahl_Art(DiPla_Z) = "A") Then
                                         GoTo AnzeigNoetig
                                     ElseIf (DiPla_Auswahl_Art(Zaehler_I) = "A") Then
@@ -145,6 +148,7 @@ BrauchtKeineAnzeige:
 
                 Signale_Mit_MaxVerzoegerung = Nothing
                 b_MinEinAuflisten = False
+                Jetzige_Verzoegerung = 0
 
                 For summe As Short = 0 To DiPla_Dim - 1
                     Fahrstr_Mit_Max_Verzgerzeiten(summe) = 32767
@@ -164,7 +168,7 @@ BrauchtKeineAnzeige:
                     End If
 
                     Fahrstr = Fahrstr + 1
-                Loop While Fahrstr < DiPla_Index - 1
+                Loop While Fahrstr < DiPla_Index
 
                 ' *******************************************************************************************
                 ' *** Meldung erzeugen, wenn Verzögerungszeiten nicht korrekt sind ***
@@ -298,7 +302,7 @@ KeineAnzeigeNoetig:
 
 BearbeitungBeenden:
             Zaehler_I = Zaehler_I + 1
-        Loop While Zaehler_I < DiPla_Index - 1
+        Loop While Zaehler_I < DiPla_Index
 
         ' ******************************************************************************************
         ' *** Das Array mit den Dynamischen Signalen der Tabelle 'StaZiEEP' für den Archivnamen holen ***
@@ -347,7 +351,7 @@ BearbeitungBeenden2:
 
 
     Public Shared Sub P12A_WiderspruecheVerwalten(ByRef qd As Short, ByRef qf As String, ByRef FiQ As Char, _
-    ByRef zd As Byte, ByRef zf As String, ByRef FiZ As Char)
+    ByRef zd As Short, ByRef zf As String, ByRef FiZ As Char)
         
 
         ' *************************************************************************************

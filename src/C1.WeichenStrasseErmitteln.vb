@@ -328,7 +328,7 @@ LabZielErreicht:
             End If
 
             If Not RichOW = Mid(EEP_SignalRicht(SchrittInd), 1, 1) Then
-                If WinkelSig < 90 And WinkelSig > 270 Then GoTo LabFehlend
+                If WinkelSig < 90 Or WinkelSig > 270 Then GoTo LabFehlend
                 GoTo LabZielEinfuegen
             End If
 

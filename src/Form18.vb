@@ -463,6 +463,7 @@ Solve_Label1:
                 ByVal e As System.EventArgs) Handles ListView2.SelectedIndexChanged
 
         '   Selektierte Hist.-Pos. aus Klärungsliste anzeigen
+        If ListView2.FocusedItem Is Nothing Then Exit Sub       ' raised again while P22 clears the list
         ReDim NeuerCode(2)                                      ' FunktionsCodes 
         ReDim NeuerText(2)                                      ' Text/FunktionsCode
         NeuerCodeInd = 2                                        ' Anzahl der Parameter

@@ -122,6 +122,7 @@ Partial Public Class Form2
                     End If
                     i = i + 1
                 Loop
+                If i = 101 Then StepAnz(xq) = 100
             Next xq
         Else                                'Ermittlung des Gleisverlaufs, da noch nicht ermittelt
             ' Every slot is preset to 999999 because the file need not supply every step. The
@@ -401,11 +402,16 @@ Partial Public Class Form2
 500:
         ' Rotate180FlipX is the same as a vertical flip, so geometry Y grows upward on screen.
         ' Anything mapping mouse positions back onto GV coordinates has to undo this flip.
+        Gr.Dispose()
+        Dim Gezeichnet As Bitmap = Hi
         Hi = CType(Hi.Clone(), Bitmap)      ' libgdiplus (Mono) flips no bitmap a Graphics drew on, but a copy of it
+        Gezeichnet.Dispose()
         Hi.RotateFlip(Drawing.RotateFlipType.Rotate180FlipX)
         ' The box is sized before the image is assigned.
         Call P09_PictureBox1Einstellen(GpX, GpY)
+        Dim AltesBild As Image = PictureBox1.Image               ' replaced below and then released
         PictureBox1.Image = Hi                                                  'Zeichnen
+        If AltesBild IsNot Nothing Then AltesBild.Dispose()
         ' Only the local reference is dropped, and PictureBox1 keeps showing the bitmap.
         Hi = Nothing
         PictureBox1.Cursor = System.Windows.Forms.Cursors.Default
@@ -530,7 +536,7 @@ Partial Public Class Form2
         '------------------------------------------------------------
         If StaZi_SigKzFunc(s1) = True Then
             ' The list stops at the first function code 0, so codes after a zero are ignored.
-            ' SelectedIndex 1 needs at least two entries, or it throws.
+            ' Index 1 is chosen, or index 0 when the signal has a single function.
             ComboBox5.Items.Clear()
             ComboBox5.BeginUpdate()
             For x = 1 To StaZi_DimFuCode
@@ -541,7 +547,7 @@ Partial Public Class Form2
                 End If
             Next x
             ComboBox5.EndUpdate()
-            ComboBox5.SelectedIndex = 1
+            ComboBox5.SelectedIndex = Math.Min(1, ComboBox5.Items.Count - 1)
             ComboBox5.Enabled = True
             ComboBox5.BackColor = Color.White
             ComboBox5.ForeColor = Color.Blue
@@ -584,7 +590,7 @@ Partial Public Class Form2
                 End If
             Next x
             ComboBox6.EndUpdate()
-            ComboBox6.SelectedIndex = 1
+            ComboBox6.SelectedIndex = Math.Min(1, ComboBox6.Items.Count - 1)
             ComboBox6.Enabled = True
             ComboBox6.Cursor = System.Windows.Forms.Cursors.Hand
             ComboBox6.BackColor = Color.White
@@ -610,7 +616,7 @@ Partial Public Class Form2
         TextBox15.Text = Nothing
         TextBox15.Enabled = False
         Label7.Text = "Alt.Z2"
-        If StaZi_SigKzFunc(s2) = True Then
+        If StaZi_SigKzFunc(s1) = True Then
             ComboBox7.Items.Clear()
             ComboBox7.BeginUpdate()
             For x = 1 To StaZi_DimFuCode
@@ -621,11 +627,11 @@ Partial Public Class Form2
                 End If
             Next x
             ComboBox7.EndUpdate()
-            ComboBox7.SelectedIndex = 1
-            ComboBox8.Enabled = True
-            ComboBox8.Cursor = System.Windows.Forms.Cursors.Hand
-            ComboBox8.BackColor = Color.White
-            ComboBox8.ForeColor = Color.Blue
+            ComboBox7.SelectedIndex = Math.Min(1, ComboBox7.Items.Count - 1)
+            ComboBox7.Enabled = True
+            ComboBox7.Cursor = System.Windows.Forms.Cursors.Hand
+            ComboBox7.BackColor = Color.White
+            ComboBox7.ForeColor = Color.Blue
         Else
             ComboBox9.BackColor = Color.White
             ComboBox9.Cursor = System.Windows.Forms.Cursors.Hand

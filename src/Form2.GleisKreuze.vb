@@ -159,10 +159,15 @@ wr:
         Next
         ' Tracks are drawn with y growing upward and flipped once here. Stored symbol positions
         ' are converted to the flipped image in P44, so they match the picture the user clicks on.
+        ZeichenGraphic.Dispose()
+        Dim Gezeichnet As Bitmap = ZeichenFlaeche
         ZeichenFlaeche = CType(ZeichenFlaeche.Clone(), Bitmap)  ' libgdiplus (Mono) flips no bitmap a Graphics drew on, but a copy of it
+        Gezeichnet.Dispose()
         ZeichenFlaeche.RotateFlip(RotateFlipType.RotateNoneFlipY)
         P09_PictureBox1Einstellen(GpX, GpY)
+        Dim AltesBild As Image = PictureBox1.Image               ' replaced below and then released
         PictureBox1.Image = ZeichenFlaeche
+        If AltesBild IsNot Nothing Then AltesBild.Dispose()
     End Sub
 #End Region
 #Region "P44_KleineSchaltflaechenErgaenzen"
@@ -347,10 +352,15 @@ wr:
                 End If
             End If
         Next
+        ZeichenGraphic.Dispose()
+        Dim Gezeichnet As Bitmap = ZeichenFlaeche
         ZeichenFlaeche = CType(ZeichenFlaeche.Clone(), Bitmap)  ' libgdiplus (Mono) flips no bitmap a Graphics drew on, but a copy of it
+        Gezeichnet.Dispose()
         ZeichenFlaeche.RotateFlip(RotateFlipType.RotateNoneFlipY)
         P09_PictureBox1Einstellen(GpX, GpY)
+        Dim AltesBild As Image = PictureBox1.Image               ' replaced below and then released
         PictureBox1.Image = ZeichenFlaeche
+        If AltesBild IsNot Nothing Then AltesBild.Dispose()
     End Sub
 #End Region
 #Region "P47_KreuzungsAusschluss"

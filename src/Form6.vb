@@ -127,9 +127,9 @@ M10:
             TabStilName(Tempind) = TempStilName(Tempind)
         Next
 
-        ' Reduced by exactly one, since Button1 refuses duplicates and exactly one entry is
-        ' expected to match AusStilId. TabStil_Dim stays unchanged, so the free slot remains.
-        TabStil_Ind = TabStil_Ind - 1  ' eins heruntersetzen
+        ' X counts the kept entries, one less than before when AusStilId matched and all of them
+        ' when it did not. TabStil_Dim stays unchanged, so the free slot remains.
+        TabStil_Ind = X
 
 
         ' Gleis-Stile-Ausschlussliste anzeigen (neu)

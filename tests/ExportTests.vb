@@ -82,9 +82,52 @@ Public Class ExportTests
             f2.Button5.PerformClick()
             Assert.Equal({"2,Alle Züge,3,Alle Züge"}, Widersprueche)
             Assert.NotEqual("Export abgeschlossen", Exportstand)
+            Assert.Contains("LuaSlot=0001,Status=P,Objekt=D,", File.ReadAllText(PexOrdner() & "PEX_Wende.pex", Text.Encoding.Default))
             f2.Close()
         End Using
     End Sub
+
+    <Fact>
+    Public Sub Auch_die_letzte_Zeile_in_ein_Stumpfgleis_fragt_F_E00_P1218()
+        Using d As New Dialoge
+            d.Antwort("F-E00-P1218") = 5
+            Dim f2 = Hauptfenster(d)
+            Importieren(d, f2, "PEX_Wende")
+            ZeileAnlegen(f2, "4", "9", Umkehr:=True)
+            ZeileAnlegen(f2, "1", "3")                      ' the last row, into the reversal track
+            f2.Button8.PerformClick()
+            f2.Button5.PerformClick()
+            Assert.Equal("Export abgeschlossen", Exportstand)
+            Assert.Contains("F-E00-P1218", d.Codes)
+            f2.Close()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Export_der_geladenen_PlanEx_Anlage_meldet_auf_demselben_Gleis_an()
+        Using d As New Dialoge
+            Dim f2 = Hauptfenster(d)
+            Importieren(d, f2, "PEX_Strecke")
+            ZeileAnlegen(f2, "1", "2")
+            f2.Button8.PerformClick()
+            f2.Button5.PerformClick()
+            Dim Anmeldung = Anmeldekontakt()
+            f2.Close()
+            f2 = PEX100.My.MyProject.Forms.Form2
+            f2.Show()
+            d.Dateien.Enqueue(PexOrdner() & "PEX_Strecke.pex")
+            f2.Button7.PerformClick()                       ' PlanEx-Anlage laden
+            f2.Button5.PerformClick()
+            Assert.Equal("Export abgeschlossen", Exportstand)
+            Assert.Equal(Anmeldung, Anmeldekontakt())
+            f2.Close()
+        End Using
+    End Sub
+
+    ''' <summary>The registration contact of the last export, as Kontakte.txt holds it.</summary>
+    Private Shared Function Anmeldekontakt() As String
+        Return File.ReadAllLines(Pfad_PlanEx.Replace("\", "/") & "TempFile/Kontakte.txt").Single(Function(z) z.Contains("Art=Anm"))
+    End Function
 
     ''' <summary>Lua's own compiler checks the syntax (luac -p).</summary>
     Private Shared Function LuaGueltig(Datei As String) As Boolean

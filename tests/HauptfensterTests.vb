@@ -174,6 +174,25 @@ Public Class HauptfensterTests
     End Sub
 
     <Fact>
+    Public Sub Startsignal_mit_nur_einer_Funktion_wird_abgewiesen()
+        Dim Ini = Pfad_EEP.Replace("\", "/") & "Signale/Signale/Hp_Blocksignal.ini"
+        Dim Vorher = File.ReadAllText(Ini)
+        Using d As New Dialoge
+            Try
+                File.WriteAllText(Ini, "[Model_SignalFunc]" & vbLf & "SF_01_FN_NAME_GER = ""Hp 0""" & vbLf)
+                Dim f2 = Hauptfenster(d)
+                Importieren(d, f2, "PEX_Strecke")
+                ZeileAnlegen(f2, "1", "2")
+                Assert.Empty(Zeilen(f2))
+                Assert.Contains("E-E02-P3002", d.Codes)     ' the start signal cannot show proceed
+                f2.Close()
+            Finally
+                File.WriteAllText(Ini, Vorher)
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub Anlage_ohne_Gleise_endet_mit_A_E21_P1206()
         Using d As New Dialoge
             Dim f2 = Hauptfenster(d)
@@ -192,6 +211,8 @@ Public Class HauptfensterTests
             File.WriteAllText(AnlagenOrdner() & "PEX_Lang.anl3", New Text.RegularExpressions.Regex("Laenge=""5000""").Replace(Strecke, "Laenge=""15000""", 1))
             Importieren(d, f2, "PEX_Lang")
             Assert.True(File.Exists(PexOrdner() & "PEX_Lang.pex"))
+            ZeileAnlegen(f2, "1", "2")                      ' draws the layout again from its stored course
+            Assert.Contains(100S, StepAnz)                  ' the long track fills all its steps
             f2.Close()
         End Using
     End Sub

@@ -321,6 +321,24 @@ Public Class StartTests
             Assert.Equal({"E-E06-BU101"}, d.Codes)
             Dim Datei = Pfad_PlanEx & "StilAuschl.txt"
             Try
+                Dim Entfernt = False
+                d.Weiter = Sub(dlg)                         ' the excluded style, then an available one, then "entfernen"
+                               If Entfernt Then Exit Sub
+                               Entfernt = True
+                               Dim Liste = Function(n As String) CType(dlg.Controls.Find(n, True)(0), ListView)
+                               Liste("ListView2").Items(0).Focused = True
+                               Ereignis(Liste("ListView2"), "OnClick", EventArgs.Empty)
+                               Liste("ListView1").Items.Cast(Of ListViewItem).First(Function(i) i.SubItems.Cast(Of ListViewItem.ListViewSubItem).Any(Function(x) x.Text.Trim() = "Holzschwellengleis")).Focused = True
+                               Ereignis(Liste("ListView1"), "OnClick", EventArgs.Empty)
+                               Dialoge.Klicken(CType(dlg.Controls.Find("Button2", True)(0), Button))
+                               Dialoge.Klicken(CType(dlg.Controls.Find("Button3", True)(0), Button))   ' Speichern
+                           End Sub
+                Dim f As New Form1
+                f.Show()
+                f.GleisSplinesAusschließenToolStripMenuItem.PerformClick()
+                f.Close()
+                d.Weiter = AddressOf Beenden
+                Assert.Contains("Standardgleis", File.ReadAllText(Datei))   ' still excluded
                 Dim f2 = Hauptfenster(d)
                 Importieren(d, f2, "PEX_Strecke")               ' every track has the excluded style
                 Assert.Equal({"E-E06-BU101", "A-E21-P1206"}, d.Codes)

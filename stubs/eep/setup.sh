@@ -32,7 +32,7 @@ for v in "$@"; do
 XML
   cat > "$HOME/.mono/registry/CurrentUser/$key/values.xml" <<XML
 <values>
-  <value name="ANLPath" type="string">$dir/Resourcen/Anlagen</value>
+  <value name="ANLPath" type="string">$dir\Resourcen\Anlagen</value>
 </values>
 XML
 done
